@@ -3136,12 +3136,16 @@ Public Class CircuitControl
     End Class
 
     ''' <summary>
-    ''' Stored as 0, 1 and 2 in _MesSecteursDrapeaux, with -1 meaning no flag.
+    ''' Stored as 0, 1 and 2 in _MesSecteursDrapeaux, with -1 meaning no flag. Aucun, Jaune and
+    ''' Rouge are the names FormMain uses for the same three values.
     ''' </summary>
     Public Enum EnumDrapeaux
         DrapeauVert
         DrapeauJaune
         DrapeauRouge
+        Aucun = DrapeauVert
+        Jaune = DrapeauJaune
+        Rouge = DrapeauRouge
     End Enum
 
 #End Region
