@@ -32,8 +32,9 @@ Public Class IpAddressControl
             AddHandler Champ.TextChanged, AddressOf Champ_TextChanged
             AddHandler Champ.Leave, AddressOf Champ_Leave
             _MesChamps(i) = Champ
-            Controls.Add(Champ)
         Next
+        ' Added together, once all four exist, since adding a control lays them all out.
+        Controls.AddRange(_MesChamps)
     End Sub
 
 #End Region
