@@ -24,7 +24,8 @@ Public Class Fichier
 	''' <param name="NomFichier">Nom du fichier</param>
 	''' <returns>Nom du fichier valide</returns>
 	Public Shared Function ObtenirNomFichierValide(ByVal NomFichier As String) As String
-		Dim Caracteres() As Char = IO.Path.GetInvalidFileNameChars
+		' Mono on Linux names only "/" and NUL, so the others a Windows name refuses are added.
+		Dim Caracteres() As Char = IO.Path.GetInvalidFileNameChars.Union("""<>|:*?\").ToArray
 		Dim Chaine As New StringBuilder(NomFichier)
 		' Replace changes every occurrence of that character at once and never changes the
 		' length: "a:b?c" gives "a_b_c".
@@ -49,9 +50,10 @@ Public Class Fichier
 			' OpenOrCreate plus the seek to the end makes each call append. FileShare.Read
 			' lets others read while this writes.
 			FluxFichier = New FileStream(Fichier, FileMode.OpenOrCreate, FileAccess.Write, FileShare.Read)
-			Ecrivain = New StreamWriter(FluxFichier, Encodage)
-			' The seek runs before any Write, so the writer's buffered text lands at the end.
+			' The seek runs before the writer is made, so its text lands at the end and an
+			' encoding preamble (the UTF-8 BOM) is written only into an empty file.
 			FluxFichier.Seek(0, SeekOrigin.End)
+			Ecrivain = New StreamWriter(FluxFichier, Encodage)
 			Ecrivain.Write(Texte)
 		Catch ex As Exception
 			' Ne rien faire, ignorer silencieusement les messages
