@@ -2322,8 +2322,8 @@ Public Class CircuitControl
     ''' repainted.
     ''' </summary>
     Public Sub AjouterVehicule(ByVal Chronometre As Integer, ByVal Canal As Integer, ByVal Position As Integer, _
-                               ByVal Numero As String, ByVal TempsPassage As TimeSpan, ByVal CouleurTexte As Color, _
-                               ByVal CouleurFond As Color)
+                               ByVal Numero As String, ByVal TempsPassage As TimeSpan, ByVal CouleurFond As Color, _
+                               ByVal CouleurTexte As Color)
         Dim IndexPointChronometrage As Integer
         Dim IndexVehicule As Integer
         Dim IndexPoint As Integer
@@ -2504,14 +2504,12 @@ Public Class CircuitControl
                             _MesPointsChronometrageVoiePrincipale(IndexPoint).Index
                         _MesVehicules(IndexVehicule).TempsSimuler = _
                             _MesVehicules(IndexVehicule).TempsSimuler.Subtract(TempsSimuler)
+                        _MesVehicules(IndexVehicule).DateHeurePassage = DateTime.Now
                         _MesVehicules(IndexVehicule).Arreter = False
                     Else
                         _MesVehicules(IndexVehicule).TempsSimuler = TimeSpan.Zero
                         _MesVehicules(IndexVehicule).Arreter = True
                     End If
-
-                    _MesVehicules(IndexVehicule).TempsSimuler = _MesVehicules(IndexVehicule). _
-                        TempsSimuler.Subtract(TempsSimuler)
 
                     TraceApp.Ecrire(TraceLevel.Verbose, "NouveauTempsPassage=" & TempsSimuler.ToString() & _
                                     ", NouveauTempsSimuler=" & _MesVehicules(IndexVehicule). _
