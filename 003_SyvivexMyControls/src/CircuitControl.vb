@@ -706,12 +706,13 @@ Public Class CircuitControl
 
     ' Fonction de création des différentes voies du circuit
     Private Sub CreerVoiesCircuit()
+        ' Rebuilds the paths from the point lists and updates the direction flags and the pit
+        ' joins. It runs after every edit; a lane with fewer than two points is left empty.
+        _GraphicsPathVoiePrincipale.Reset()
+        _GraphicsPathVoieStands.Reset()
+
         ' Voie principale
         If _MonCircuit.PointsVoiePrincipale.Count > 1 Then
-            ' Rebuilds the paths from the point lists and updates the direction flags and the pit
-            ' joins. It runs after every edit.
-            _GraphicsPathVoiePrincipale.Reset()
-
             CreerGraphicsPath(_GraphicsPathVoiePrincipale, _MonCircuit.PointsVoiePrincipale)
         End If
 
@@ -724,8 +725,6 @@ Public Class CircuitControl
 
         ' Voie stands
         If _MonCircuit.PointsVoieStands.Count > 1 Then
-            _GraphicsPathVoieStands.Reset()
-
             CreerGraphicsPath(_GraphicsPathVoieStands, _MonCircuit.PointsVoieStands)
         End If
 
