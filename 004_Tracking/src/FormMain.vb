@@ -566,7 +566,13 @@ Public Class FormMain
 
     Private Sub tsmiOuvrirRepertoireLogs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiOuvrirRepertoireLogs.Click
         Try
-            Process.Start(MesParametres.RepertoireLogs)
+            ' Mono's Process.Start(folder) gives up before trying the desktop's opener, so under
+            ' Mono (Unix) xdg-open is started by name, with the folder in Unix form.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                Process.Start("xdg-open", """" & MesParametres.RepertoireLogs.Replace("\", "/") & """")
+            Else
+                Process.Start(MesParametres.RepertoireLogs)
+            End If
         Catch ex As Exception
         End Try
     End Sub
@@ -787,10 +793,10 @@ Public Class FormMain
         Dim i As Integer, k As Integer = 1, j As Integer
         Dim TexteLibre() As String
 
-        If Not MonControlCircuit.ModeEdition Then
+        ' Supprimer les boutons (edit mode shows none)
+        SupprimerBoutonsDrapeaux()
 
-            ' Supprimer les boutons
-            SupprimerBoutonsDrapeaux()
+        If Not MonControlCircuit.ModeEdition Then
 
             ' Créer les boutons
             If MesParametres.AfficherDrapeauxSecteurs AndAlso MonControlCircuit.NombreSecteurs <> 0 Then
