@@ -104,18 +104,12 @@ Public Class NetworkTests
             Attendre(Function() Principale.MonClientTcp.Connecte)
             Assert.Equal("127.0.0.1:" & Serveur1.Port, Principale.tsslConnexionReseauValeur.Text)
 
-            Dim Minuterie As New Timer With {.Interval = 100}
-            AddHandler Minuterie.Tick,
-                Sub()
-                    For Each Options In Application.OpenForms.OfType(Of FormOptions)().ToArray()
-                        Minuterie.Stop()
-                        Options.numPort.Value = Serveur2.Port
-                        Options.btOK.PerformClick()
-                    Next
-                End Sub
-            Minuterie.Start()
+            Dialogue.Repondre(Sub(Fenetre)
+                                  Dim Options = CType(Fenetre, FormOptions)
+                                  Options.numPort.Value = Serveur2.Port
+                                  Options.btOK.PerformClick()
+                              End Sub)
             Principale.tsmiOptions.PerformClick()
-            Minuterie.Dispose()
 
             Attendre(Function() Serveur2.Recu() = "$1" & vbCrLf)
             Attendre(Function() Principale.MonClientTcp.Connecte AndAlso Principale.MonClientTcp.PortDistant = Serveur2.Port)

@@ -2,7 +2,7 @@ Imports Tracking
 
 ''' <summary>
 ''' Job 9: Outils > Options on FormMain's default instance (the one FormOptions reads), the dialog
-''' filled and closed by a timer that runs inside its modal loop.
+''' filled and closed from inside its modal loop (Dialogue.Repondre).
 ''' </summary>
 Public Class OptionsTests
 
@@ -21,23 +21,15 @@ Public Class OptionsTests
             End With
             Principale.Show()
 
-            Dim Minuterie As New Timer With {.Interval = 100}
-            AddHandler Minuterie.Tick,
-                Sub()
-                    Dim Options As FormOptions = Nothing
-                    For Each Fenetre As Form In Application.OpenForms
-                        If TypeOf Fenetre Is FormOptions AndAlso Fenetre.Visible Then Options = CType(Fenetre, FormOptions)
-                    Next
-                    If Options Is Nothing Then Return
-                    Minuterie.Stop()
+            Dialogue.Repondre(
+                Sub(Fenetre)
+                    Dim Options = CType(Fenetre, FormOptions)
                     Options.rbModeSuiviVehicule.Checked = True
                     Options.numPort.Value = 14001
                     Options.chkPositionVehicules.Checked = False
                     If ok Then Options.btOK.PerformClick() Else Options.btAnnuler.PerformClick()
-                End Sub
-            Minuterie.Start()
+                End Sub)
             Principale.tsmiOptions.PerformClick()
-            Minuterie.Dispose()
 
             With Principale.MesParametres
                 Assert.Equal(ok, .ModeSuiviVehicule)
