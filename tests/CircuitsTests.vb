@@ -3,7 +3,7 @@ Imports Syvivex.MyFunctions
 Imports Tracking
 
 ''' <summary>
-''' Jobs 6, 7 and 8: Save, Save As, Open and Delete through FormMain and the FormCircuit dialog,
+''' Save, Save As, Open and Delete through FormMain and the FormCircuit dialog,
 ''' in a circuit folder of the test's own.
 ''' </summary>
 Public Class CircuitsTests

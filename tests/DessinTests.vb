@@ -2,9 +2,10 @@ Imports Tracking
 Imports Syvivex.MyControls
 
 ''' <summary>
-''' Jobs 3, 4, 5 and 11 on a new FormMain in circuit-creation mode, through its toolbar and the
-''' circuit control's own mouse handlers (control coordinates, zoom 100 %); modal dialogs are
-''' answered through Dialogue.Repondre.
+''' Drawing, timing loops and labels, background image and colour, and the log folder, on a
+''' new FormMain in circuit-creation mode, through its toolbar and the circuit control's own
+''' mouse handlers (control coordinates, zoom 100 %); modal dialogs are answered through
+''' Dialogue.Repondre.
 ''' </summary>
 Public Class DessinTests
 
@@ -50,10 +51,10 @@ Public Class DessinTests
         Principale.tsbTexteLibre.PerformClick()
     End Sub
 
-    ' Job 3: points added, moved, made curved, inserted and deleted, a pit lane cut back to one
+    ' Drawing and editing: points added, moved, made curved, inserted and deleted, a pit lane cut back to one
     ' point (its old line must go from the window), the direction, then display mode.
     <Fact>
-    Public Sub Job3_Dessiner_et_modifier()
+    Public Sub Dessiner_et_modifier()
         Avec(Sub(Principale, Controle)
             Dim Voie = Controle.MonCircuit.PointsVoiePrincipale
             Carre(Controle)
@@ -93,10 +94,10 @@ Public Class DessinTests
         End Sub)
     End Sub
 
-    ' Job 4: two loops from the chronometer menu, a label typed with a semicolon and placed on the
+    ' Timing loops and label: two loops from the chronometer menu, a label typed with a semicolon and placed on the
     ' right; display mode then shows two sectors with their flag buttons, which edit mode removes.
     <Fact>
-    Public Sub Job4_Boucles_et_intitule()
+    Public Sub Boucles_et_intitule()
         Avec(Sub(Principale, Controle)
             Dim Voie = Controle.MonCircuit.PointsVoiePrincipale
             Dim Chrono1 = CType(Principale.tsddbBouclesChronometrage.DropDownItems(1), ToolStripMenuItem)
@@ -121,9 +122,9 @@ Public Class DessinTests
         End Sub)
     End Sub
 
-    ' Job 5: a PNG picked in the Open dialog, a colour taken with OK, then the image removed.
+    ' Background image and colour: a PNG picked in the Open dialog, a colour taken with OK, then the image removed.
     <Fact>
-    Public Sub Job5_Image_et_couleur_de_fond()
+    Public Sub Image_et_couleur_de_fond()
         Dim Fichier = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".png")
         Call New Bitmap(40, 30).Save(Fichier, Imaging.ImageFormat.Png)
         Avec(Sub(Principale, Controle)
@@ -148,10 +149,10 @@ Public Class DessinTests
         File.Delete(Fichier)
     End Sub
 
-    ' Job 11: the log folder, in Unix form, reaches the xdg-open stand-in of stubs/bin, whose
+    ' Open the log folder: the log folder, in Unix form, reaches the xdg-open stand-in of stubs/bin, whose
     ' output a wrapper put first on PATH writes to a file.
     <Fact>
-    Public Sub Job11_Ouvrir_repertoire_logs()
+    Public Sub Ouvrir_repertoire_logs()
         Dim Dossier = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
         Dim Bouchon = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/bin/xdg-open"))
         Dim Sortie = Path.Combine(Dossier, "sortie")

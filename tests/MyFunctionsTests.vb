@@ -1,7 +1,7 @@
 Imports Syvivex.MyFunctions
 
 ''' <summary>
-''' Jobs 17 to 23: the public calls of Syvivex.MyFunctions. The FTP tests need the project's
+''' The public calls of Syvivex.MyFunctions. The FTP tests need the project's
 ''' vsftpd (stubs/ftp/start.sh), found through SYVIVEX_FTP_HOTE and SYVIVEX_FTP_PORT.
 ''' </summary>
 Public Class MyFunctionsTests
@@ -31,7 +31,6 @@ Public Class MyFunctionsTests
         Return Resultat
     End Function
 
-    ' Job 17
     <Fact>
     Public Sub Archive_fichier_et_octets_aller_retour()
         Dim Texte = String.Join(",", Enumerable.Range(0, 3000))
@@ -58,7 +57,7 @@ Public Class MyFunctionsTests
         Assert.Null(Archive.Decompresser(New Byte() {0, 0, 0, 0, 5, 0, 0, 0}))
     End Sub
 
-    ' Job 18: the check values of CRC.vb's comments.
+    ' The check values of CRC.vb's comments.
     <Fact>
     Public Sub Crc_direct_et_inverse()
         Assert.Equal(&H29B1UI, CRC.CalculerCrc("123456789", &H1021UI, &HFFFFUI))
@@ -74,7 +73,6 @@ Public Class MyFunctionsTests
         Assert.Equal(&H1234UI, CRC.CalculerCrc(New Byte() {}, &H1021UI, &H51234UI))
     End Sub
 
-    ' Job 19
     <Fact>
     Public Sub Conversion_alignement_temps_entier()
         Dim Horizontal, Vertical As StringAlignment
@@ -110,7 +108,6 @@ Public Class MyFunctionsTests
         Assert.Equal(Attendu, Conversion.StringToInteger(Texte))
     End Sub
 
-    ' Job 20
     <Fact>
     Public Sub Fichier_nom_texte_version_tris()
         Assert.Equal("a_b_c_d", Fichier.ObtenirNomFichierValide("a:b?c\d"))
@@ -134,7 +131,7 @@ Public Class MyFunctionsTests
         Assert.Equal({Chemin("a"), Chemin("b"), Chemin("C")}, Fichier.TrierFichiersParDateModification(Fichiers.ToArray(), False))
     End Sub
 
-    ' Job 21: test, upload and download against the real server, with progress shown.
+    ' FTP: test, upload and download against the real server, with progress shown.
     <Fact>
     Public Sub Ftp_tester_envoyer_telecharger()
         Dim Client As New FTP(Hote, PortFtp, "anonymous", "", 10, True) With {.AfficherProgression = True}
@@ -143,9 +140,9 @@ Public Class MyFunctionsTests
         Assert.NotEqual(-1, Attendre(Client, Sub() Client.TesterConnexion("/")).Item1)
 
         Dim Contenu = String.Join(vbLf, Enumerable.Range(0, 2000))
-        Dim Envoi = Attendre(Client, Sub() Client.EnvoyerFichiers(Chemin("envoi.txt", Contenu), "/job21.txt"))
+        Dim Envoi = Attendre(Client, Sub() Client.EnvoyerFichiers(Chemin("envoi.txt", Contenu), "/ftp.txt"))
         Assert.Equal(250, Envoi.Item1)
-        Dim Reception = Attendre(Client, Sub() Client.TelechargerFichiers("/job21.txt", Chemin("recu.txt")))
+        Dim Reception = Attendre(Client, Sub() Client.TelechargerFichiers("/ftp.txt", Chemin("recu.txt")))
         Assert.Equal(226, Reception.Item1)
         Assert.Equal(Contenu, File.ReadAllText(Chemin("recu.txt")))
         Assert.NotEmpty(Pourcentages)
@@ -187,7 +184,6 @@ Public Class MyFunctionsTests
         Assert.Equal(Taille, Info.Taille)
     End Sub
 
-    ' Job 22
     <Fact>
     Public Sub Image_lire_redimensionner_griser_ecrire()
         Using Rouge As New Bitmap(40, 20)
@@ -229,7 +225,7 @@ Public Class MyFunctionsTests
         Assert.Null(Relue.SourceBase64String)
     End Sub
 
-    ' Job 23: under Mono, user32.dll is the stand-in stubs/user32.
+    ' Suspend and resume drawing: under Mono, user32.dll is the stand-in stubs/user32.
     <Fact>
     Public Sub Api_suspendre_reprendre_dessin()
         Using Etiquette As New Label With {.Text = "avant"}

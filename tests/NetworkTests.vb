@@ -2,7 +2,7 @@ Imports Tracking
 Imports Syvivex.MyControls
 
 ''' <summary>
-''' Jobs 13 to 15: tracking mode on FormMain's default instance, against TcpListeners of the test
+''' Tracking mode on FormMain's default instance, against TcpListeners of the test
 ''' on 127.0.0.1 standing for the timing servers.
 ''' </summary>
 Public Class NetworkTests
@@ -94,7 +94,7 @@ Public Class NetworkTests
         Return GetType(CircuitControl).GetField(Nom, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Controle)
     End Function
 
-    ' Job 13: connects, shows the link, sends $1, and follows Options to another server.
+    ' Connection: connects, shows the link, sends $1, and follows Options to another server.
     <Fact>
     Public Sub Connexion_envoie_1_et_suit_les_options()
         Dim Serveur1 As New Serveur, Serveur2 As New Serveur
@@ -147,7 +147,7 @@ Public Class NetworkTests
         End Try
     End Sub
 
-    ' Job 14: the frames of the server.
+    ' The frames of the server.
     <Fact>
     Public Sub Trames_circuit_vehicules_drapeau_course()
         Dim Serveur1 As New Serveur
@@ -185,7 +185,7 @@ Public Class NetworkTests
         End Try
     End Sub
 
-    ' Job 15: a flag button asks first; Yes sends the frame to both servers, draws and logs it,
+    ' Sector flags: a flag button asks first; Yes sends the frame to both servers, draws and logs it,
     ' No does nothing.
     <Theory>
     <InlineData(True)>

@@ -1,7 +1,7 @@
 Imports Tracking
 
 ''' <summary>
-''' Job 9: Outils > Options on FormMain's default instance (the one FormOptions reads), the dialog
+''' Outils > Options on FormMain's default instance (the one FormOptions reads), the dialog
 ''' filled and closed from inside its modal loop (Dialogue.Repondre).
 ''' </summary>
 Public Class OptionsTests

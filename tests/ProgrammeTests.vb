@@ -5,7 +5,7 @@ Imports Syvivex.MyTrace
 Imports Tracking
 
 ''' <summary>
-''' Jobs 1, 2, 10, 12 and 16 through FormMain, and the settings file they rest on. Each test starts
+''' Start, new circuit, language, quit and trace through FormMain, and the settings file they rest on. Each test starts
 ''' and ends without Settings.xml, in English, so that the others start from the defaults.
 ''' </summary>
 Public Class ProgrammeTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Example of the public calls of Syvivex.MyFunctions (jobs 17 to 23): the first argument picks
+''' Example of the public calls of Syvivex.MyFunctions: the first argument picks
 ''' the call, the next ones give its input, and the result is printed. No argument prints the list.
 ''' </summary>
 Module Programme

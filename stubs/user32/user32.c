@@ -1,5 +1,5 @@
 /*
- * Stand-in for user32.dll, the Windows DLL that Syvivex.MyFunctions.API calls (job 23).
+ * Stand-in for user32.dll, the Windows DLL that Syvivex.MyFunctions.API calls.
  * Under Mono, Windows Forms draws through X11, so there is no Windows message to send: both
  * functions do nothing. SendMessage returns 0, what WM_SETREDRAW returns; HideCaret returns
  * TRUE as if the caret were hidden. Built by tests/run:
