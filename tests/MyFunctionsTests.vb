@@ -88,6 +88,7 @@ Public Class MyFunctionsTests
     <Theory>
     <InlineData(3723045, "", "1:02:03.045")>
     <InlineData(5007, "", "5.007")>
+    <InlineData(86700000, "", "24:05:00.000")>
     <InlineData(5013, "[h:][mm:]ss.fff", "5.013")>
     <InlineData(600000, "[h:][mm:]ss.fff", "10:00.000")>
     <InlineData(57013, "[h:][mm:]ss.fff", "57.013")>
@@ -172,6 +173,25 @@ Public Class MyFunctionsTests
         Dim Test = Attendre(Ferme, Sub() Ferme.TesterConnexion("/"))
         Assert.Equal(-1, Test.Item1)
         Assert.NotEmpty(Test.Item2)
+    End Sub
+
+    <Fact>
+    Public Sub Ftp_annuler_telechargement_laisse_les_fichiers_suivants()
+        Dim Client As New FTP(Hote, PortFtp, "anonymous", "", 10, True)
+        Attendre(Client, Sub() Client.EnvoyerFichiers({Chemin("gros.txt", New String("g"c, 200000)), Chemin("petit.txt", "petit")}, {"/annule-gros.txt", "/annule-petit.txt"}))
+        Dim Local = Chemin("local.txt", "garde")
+        ' The first progress report holds the transfer of the first file while it is cancelled.
+        Dim Demarre As New Threading.ManualResetEvent(False)
+        Client.AfficherProgression = True
+        AddHandler Client.TransfertProgression, Sub(Pourcentage)
+                                                    Demarre.Set()
+                                                    Threading.Thread.Sleep(500)
+                                                End Sub
+        Client.TelechargerFichiers({"/annule-gros.txt", "/annule-petit.txt"}, {Chemin("recu-gros.txt"), Local})
+        Assert.True(Demarre.WaitOne(20000), "no TransfertProgression")
+        Client.FermerConnexion()
+        Assert.False(Client.ConnexionEnCours)
+        Assert.Equal("garde", File.ReadAllText(Local))
     End Sub
 
     <Theory>

@@ -142,7 +142,12 @@ Public Class Archive
 			ReDim Octets(TailleLecture - 1)
 			' Rewind, because the gzip stream reads from the MemoryStream's current position.
 			FluxOrigine.Position = 0
-			FluxCompression.Read(Octets, 0, Octets.Length)
+			' One read may return fewer bytes than asked, so read until the array is full.
+			Dim Position As Integer = 0
+			Do
+				TailleLecture = FluxCompression.Read(Octets, Position, Octets.Length - Position)
+				Position += TailleLecture
+			Loop While TailleLecture <> 0 AndAlso Position < Octets.Length
 		Catch ex As Exception
 			Syvivex.MyTrace.TraceApp.Ecrire(ex)
 			Return Nothing

@@ -85,7 +85,7 @@ Public Class Conversion
 		' gives "5.007".
 		If Format = "" Then
 			' Aucun format demandé, affichage standard
-			If Temps.Hours <> 0 Then
+			If Temps.Days <> 0 OrElse Temps.Hours <> 0 Then
 				Return String.Format("{0}:{1:D2}:{2:D2}.{3:D3}", CInt(Math.Floor(Temps.TotalHours)), Temps.Minutes, Temps.Seconds, Temps.Milliseconds)
 			ElseIf Temps.Minutes <> 0 Then
 				Return String.Format("{0}:{1:D2}.{2:D3}", Temps.Minutes, Temps.Seconds, Temps.Milliseconds)

@@ -367,6 +367,7 @@ Public Class FTP
                     BuilderResultat.AppendLine("[" & CStr(CodeRetour) & "] Rename > " & FichierDestinationTemp)
                 End If
                 'Si annulation, fichier temporaire ne sera pas effacé
+                If _AnnulerTransfert Then Exit For
             Next
         Catch Err As System.Threading.ThreadAbortException
             ' An abort from FermerConnexion lands here. Marking the run as cancelled
@@ -378,6 +379,8 @@ Public Class FTP
             ' the failure.
             CodeRetour = -1
             BuilderResultat.AppendLine(Err.Message)
+            ' Closes the connections of a request left open by the failure.
+            If MaConnexion IsNot Nothing Then MaConnexion.Abort()
         Finally
             ' Closes the local file when an exception left it open. Closing an already closed
             ' FileStream has no effect.
@@ -401,7 +404,7 @@ Public Class FTP
         Dim TailleBuffer(TAILLE_BUFFER - 1) As Byte
         Dim DernierTransfertProgression As Date
 
-        Dim MaConnexion As Net.FtpWebRequest
+        Dim MaConnexion As Net.FtpWebRequest = Nothing
         Dim ReponseServeur As Net.FtpWebResponse
         Dim FluxEntrant As IO.Stream
         Dim FichierDestinnation As IO.FileStream = Nothing
@@ -492,6 +495,7 @@ Public Class FTP
                 FichierDestinnation.Close()
                 FluxEntrant.Close()
                 ReponseServeur.Close()
+                If _AnnulerTransfert Then Exit For
             Next
         Catch Err As System.Threading.ThreadAbortException
             ' Same handling as for an upload abort: ResultatCommande is not raised.
@@ -500,6 +504,8 @@ Public Class FTP
             TraceApp.Ecrire(Err)
             CodeRetour = -1
             BuilderResultat.AppendLine(Err.Message)
+            ' Closes the connections of a request left open by the failure.
+            If MaConnexion IsNot Nothing Then MaConnexion.Abort()
         Finally
             If FichierDestinnation IsNot Nothing Then FichierDestinnation.Close()
         End Try
@@ -560,6 +566,8 @@ Public Class FTP
             If Not Resultat Then
                 _MonThreadFtp.Abort()
                 _MonThreadFtp.Join()
+                ' The abort is raised again after the thread's catch, past the line that clears the flag.
+                _ConnexionEnCours = False
             End If
         End If
     End Sub

@@ -50,9 +50,8 @@ Public Class Image
             Return Resultat
         End Get
         Set(ByVal value As String)
-            ' GDI+ needs a bitmap's source stream to stay open for the bitmap's lifetime.
-            ' ConvertirBitmap closes its stream, so the result is copied into a bitmap that
-            ' does not depend on it. Invalid Base64 or image data leaves Source as Nothing.
+            ' ConvertirBitmap returns a bitmap that no longer depends on its stream, and the
+            ' result is copied once more. Invalid Base64 or image data leaves Source as Nothing.
             Try
                 'Convertir le résultat en Byte() et ensuite en Bitmap.
                 Dim Resultat() As Byte = Convert.FromBase64String(value)
@@ -146,7 +145,10 @@ Public Class Image
     Public Shared Function ConvertirBitmap(ByVal Octets() As Byte) As Bitmap
         Dim Resultat As Bitmap
         Using Memoire As New MemoryStream(Octets)
-            Resultat = New Bitmap(Memoire)
+            ' GDI+ needs the stream for the bitmap's lifetime, so the copy is made before it closes.
+            Using Original As New Bitmap(Memoire)
+                Resultat = New Bitmap(Original)
+            End Using
         End Using
         Return Resultat
     End Function
