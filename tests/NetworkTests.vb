@@ -9,6 +9,8 @@ Public Class NetworkTests
 
     ' Three loops on a closed square: three sectors.
     Const TRAME_CIRCUIT As String = "$9;4;0;True;True;0;0;1;1;True;;2;400;0;1;2;True;;2;400;400;1;3;True;;2;0;400;0;0;True;;2"
+    ' The same with a pit lane and its loops (1, 4) and (1, 5), rejoining the main lane after its last loop.
+    Const TRAME_CIRCUIT_STANDS As String = "$9;4;4;True;True;0;0;1;1;True;;2;400;0;1;2;True;;2;400;400;1;3;True;;2;0;400;0;0;True;;2;350;400;0;0;True;;2;300;450;1;4;True;;2;50;450;1;5;True;;2;0;300;0;0;True;;2"
 
     ' One timing server: accepts the latest connection, reads what it sends, sends frames.
     Private Class Serveur
@@ -179,6 +181,22 @@ Public Class NetworkTests
             Serveur1.Envoyer("$12")
             Attendre(Function() Principale.tsslNombreVehiculesValeur.Text = "0")
             Assert.Equal(0, Principale.dgvClassement.RowCount)
+
+            ' Leaving the pits after the last main loop, a vehicle heads for the first loop.
+            Serveur1.Envoyer(TRAME_CIRCUIT_STANDS, "$10;1;5;1;9;70000;-1;-16777216")
+            Attendre(Function() Principale.tsslNombreVehiculesValeur.Text = "1")
+            Dim Vehicules = CType(Champ(Principale.MonControlCircuit, "_MesVehicules"), List(Of CircuitControl.CircuitVehicule))
+            Assert.Equal(0, Vehicules.Single().IndexPointChronometrage)
+
+            ' A report at a loop inside the current segment keeps the time left and restarts the clock there.
+            Serveur1.Envoyer("$10;1;1;1;5;60000;-1;-16777216", "$10;1;1;1;5;62000;-1;-16777216")
+            Attendre(Function() Vehicules.Exists(Function(v) v.Numero = "5" AndAlso v.TempsSimuler = TimeSpan.FromSeconds(2)))
+            Dim Cinq = Vehicules.Single(Function(v) v.Numero = "5")
+            Threading.Thread.Sleep(1200)
+            Dim Avant = Date.Now
+            Serveur1.Envoyer("$10;1;2;1;5;63000;-1;-16777216")
+            Attendre(Function() Cinq.DateHeurePassage >= Avant)
+            Assert.InRange(Cinq.TempsSimuler.TotalMilliseconds, 500, 800)
         Finally
             Fermer()
             Serveur1.Arreter()

@@ -512,6 +512,7 @@ Public Class CircuitControl
             TailleTexte = _TaillePointVehicule
             Do
                 TailleTexte -= 1
+                If _PoliceCarcatereVehicule IsNot Nothing Then _PoliceCarcatereVehicule.Dispose()
                 _PoliceCarcatereVehicule = New Font("Microsoft Sans Serif", TailleTexte, FontStyle.Bold)
                 Taille = TextRenderer.MeasureText("00", _PoliceCarcatereVehicule)
             Loop While Taille.Width > _TaillePointVehicule
@@ -803,6 +804,7 @@ Public Class CircuitControl
                 ReDim PointsCalcules(GraphicsPath.PathPoints.Length - 1)
                 Array.Copy(GraphicsPath.PathPoints, PointsCalcules, GraphicsPath.PathPoints.Length)
             End If
+            GraphicsPath.Dispose()
 
             ' Calcul des points entre les points inscrits dans l'objet Circuit
             _MesPointsCalculesVoiePrincipale = CalculerPointsVoie(PointsCalcules)
@@ -867,6 +869,7 @@ Public Class CircuitControl
 
             ReDim PointsCalcules(GraphicsPath.PathPoints.Length - 1)
             Array.Copy(GraphicsPath.PathPoints, PointsCalcules, GraphicsPath.PathPoints.Length)
+            GraphicsPath.Dispose()
 
             ' Calcul des points entre les points inscrits dans l'objet Circuit
             _MesPointsCalculesVoieStands = CalculerPointsVoie(PointsCalcules.ToArray)
@@ -1613,6 +1616,7 @@ Public Class CircuitControl
         Matrice.Translate(OffsetX, OffsetY)
         Matrice.Invert()
         Matrice.TransformPoints(Coordonnees)
+        Matrice.Dispose()
 
         Return Coordonnees(0)
     End Function
@@ -1802,9 +1806,8 @@ Public Class CircuitControl
                     ' Dessin du ou des véhicules
                     DessinerVehicules(e.Graphics, Zoom)
                 End If
-
-                Matrice.Dispose()
             End If
+            Matrice.Dispose()
 
             MyBase.OnPaint(e)
         Catch ex As Exception
@@ -1947,16 +1950,19 @@ Public Class CircuitControl
 
         If _GraphicsPathSecteursVert.PointCount <> 0 Then
             ' Flag paths are drawn one unit wider than the track so the flag colour covers it.
+            Pen.Dispose()
             Pen = New Pen(Color.Lime, _TailleVoie / Zoom + 1)
             g.DrawPath(Pen, _GraphicsPathSecteursVert)
         End If
 
         If _GraphicsPathSecteursJaune.PointCount <> 0 Then
+            Pen.Dispose()
             Pen = New Pen(Color.Yellow, _TailleVoie / Zoom + 1)
             g.DrawPath(Pen, _GraphicsPathSecteursJaune)
         End If
 
         If _GraphicsPathSecteursRouge.PointCount <> 0 Then
+            Pen.Dispose()
             Pen = New Pen(Color.Red, _TailleVoie / Zoom + 1)
             g.DrawPath(Pen, _GraphicsPathSecteursRouge)
         End If
@@ -1966,6 +1972,7 @@ Public Class CircuitControl
             Zoom)
         Dim DemiTaillePoint As New SizeF(RectanglePoint.Width / 2, RectanglePoint.Height / 2)
         Dim BrushPoint As New SolidBrush(_CouleurPointChronometrage)
+        Pen.Dispose()
         Pen = New Pen(_CouleurVoiePrincipale, 3 / Zoom)
 
         ' Gestion de l'affichage des noms des voies
@@ -2263,15 +2270,15 @@ Public Class CircuitControl
 
         If _MesPointsChronometrageVoiePrincipale IsNot Nothing Then
             ' Returns the entry before the first loop, from entry 1 on, whose index lies beyond
-            ' the rejoin point. If no loop does, the result is 0, the (1, 1) loop. Without main
-            ' loops it is -1.
+            ' the rejoin point. If no loop does, the rejoin point follows the last loop, which is
+            ' returned. Without main loops it is -1.
             For i = 1 To _MesPointsChronometrageVoiePrincipale.Length - 1
                 If _IndexPointIntersection < _MesPointsChronometrageVoiePrincipale(i).Index Then
                     Return i - 1
                 End If
             Next
 
-            IndexPoint = 0
+            IndexPoint = _MesPointsChronometrageVoiePrincipale.Length - 1
         Else
             IndexPoint = -1
         End If
