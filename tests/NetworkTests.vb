@@ -178,6 +178,9 @@ Public Class NetworkTests
             Assert.Null(Principale.dgvClassement.Rows(0).Cells(0).Value)
             Assert.Equal({-1, 1, -1}, CType(Champ(Principale.MonControlCircuit, "_MesSecteursDrapeaux"), Integer()))
 
+            ' A frame too short to read is dropped, so the frames after it are still read.
+            Serveur1.Envoyer("$10;1")
+            Threading.Thread.Sleep(200)
             Serveur1.Envoyer("$12")
             Attendre(Function() Principale.tsslNombreVehiculesValeur.Text = "0")
             Assert.Equal(0, Principale.dgvClassement.RowCount)

@@ -72,8 +72,11 @@ Public Class FormCircuit
         'sélectonner le premier circuit
         If Circuits.Length > 0 Then
             ' This raises SelectedIndexChanged, which loads the first preview; an empty folder
-            ' leaves no selection and a blank label.
+            ' leaves no selection, an empty preview and a blank label.
             cldCircuit.SelectedIndex = 0
+        Else
+            MonControlCircuit.AfficherCircuit(New CircuitControl.Circuit, False)
+            lblSensHoraire.Text = ""
         End If
 
     End Sub
@@ -103,8 +106,10 @@ Public Class FormCircuit
         Select Case _Action
             Case EnumAction.Ouvrir
                 'charger le circuit
-                Fichier = _RepertoireCircuit & "\" & cldCircuit.Text & ".xml"
-                Me.DialogResult = DialogResult.OK
+                If cldCircuit.Text <> "" Then
+                    Fichier = _RepertoireCircuit & "\" & cldCircuit.Text & ".xml"
+                    Me.DialogResult = DialogResult.OK
+                End If
 
             Case EnumAction.Enregistrer
                 ' The cleaned name is written back into the box; if nothing valid remains, the

@@ -865,10 +865,11 @@ Public Class FormMain
 
         For i = flpPanel.Count - 1 To 0 Step -1
             For j = flpPanel(i).Controls.Count - 1 To 0 Step -1
-                ' Each button's Click handler is detached before the button leaves its panel. The
-                ' panel is then disposed.
+                ' Each button's Click handler is detached before the button and its font are
+                ' disposed, which takes the button out of its panel. The panel is then disposed.
                 RemoveHandler flpPanel(i).Controls(j).Click, AddressOf DrapeauxClick
-                flpPanel(i).Controls.RemoveAt(j)
+                flpPanel(i).Controls(j).Font.Dispose()
+                flpPanel(i).Controls(j).Dispose()
             Next
             Me.Controls.Remove(flpPanel(i))
             flpPanel(i).Dispose()
@@ -1597,7 +1598,8 @@ Public Class FormMain
                                             Point.Intitule = TabDonnees(10 + CumulValeurs)
                                             ' The disposition arrives as its numeric value in
                                             ' text. CType on a non-numeric string throws, which
-                                            ' ends this pass in the outer handler.
+                                            ' ends this pass in the outer handler, where the frame
+                                            ' is dropped.
                                             Point.Disposition = CType(TabDonnees(11 + CumulValeurs), CircuitControl.EnumDispostion)
 
                                             ' Ajoute le point
@@ -1712,6 +1714,7 @@ Public Class FormMain
                     ' Removes everything up to and including the last line feed seen, so a frame
                     ' still arriving is kept intact for later.
                     MonClientTcp.SupprimerBuffer(0, FinTrame + 1)
+                    FinTrame = -1
                 End If
 
                 ' Vehicle frames only refresh the count in the status bar.
@@ -1740,6 +1743,9 @@ Public Class FormMain
 
         Catch ex As Exception
             MyTrace.TraceApp.Ecrire(ex)
+            ' A frame that throws is dropped with those before it, so the next call does not
+            ' parse it again.
+            If FinTrame <> -1 Then MonClientTcp.SupprimerBuffer(0, FinTrame + 1)
         End Try
     End Sub
 
