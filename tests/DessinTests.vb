@@ -111,7 +111,7 @@ Public Class DessinTests
             Assert.Equal({1, 1}, {Voie(0).Chronometre, Voie(0).Canal})
             Assert.Equal({1, 3}, {Voie(2).Chronometre, Voie(2).Canal})
             Assert.Equal("EpingleA", Voie(1).Intitule)
-            Assert.Equal(CircuitControl.EnumDispostion.Droite, Voie(1).Disposition)
+            Assert.Equal(CircuitControl.EnumDisposition.Droite, Voie(1).Disposition)
 
             Principale.tsbEdition.PerformClick()
             Assert.Equal(2, Controle.NombreSecteurs)

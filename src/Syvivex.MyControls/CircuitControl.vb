@@ -66,7 +66,7 @@ Public Class CircuitControl
     ''' </summary>
     Private _IndexPointIntersection As Integer
 
-    Private _IndexPointSubrillance As Integer
+    Private _IndexPointSurbrillance As Integer
     Private _IndexPointSelection As Integer
 
     ''' <summary>
@@ -91,7 +91,7 @@ Public Class CircuitControl
     Private _PremierPointStandFermer As Boolean
     Private _DernierPointStandFermer As Boolean
 
-    Private _PoliceCarcatereVehicule As Font
+    Private _PoliceCaractereVehicule As Font
     Private _FormatTexteVehicule As StringFormat
 
     ' Déclaration des constantes
@@ -174,7 +174,7 @@ Public Class CircuitControl
         Get
             ' Exposed as a percentage of the stored scale factor, so 150 sets 1.5. Only edit mode
             ' accepts a change, and values are clamped to 25–300 %.
-            Return CInt(_Zoom * CSng(100))
+            Return CInt(_Zoom * 100)
         End Get
         Set(ByVal Value As Integer)
             If _ModeEdition = True Then
@@ -512,9 +512,9 @@ Public Class CircuitControl
             TailleTexte = _TaillePointVehicule
             Do
                 TailleTexte -= 1
-                If _PoliceCarcatereVehicule IsNot Nothing Then _PoliceCarcatereVehicule.Dispose()
-                _PoliceCarcatereVehicule = New Font("Microsoft Sans Serif", TailleTexte, FontStyle.Bold)
-                Taille = TextRenderer.MeasureText("00", _PoliceCarcatereVehicule)
+                If _PoliceCaractereVehicule IsNot Nothing Then _PoliceCaractereVehicule.Dispose()
+                _PoliceCaractereVehicule = New Font("Microsoft Sans Serif", TailleTexte, FontStyle.Bold)
+                Taille = TextRenderer.MeasureText("00", _PoliceCaractereVehicule)
             Loop While Taille.Width > _TaillePointVehicule
 
             Invalidate()
@@ -651,7 +651,7 @@ Public Class CircuitControl
         ' Déclaration d'un secteur rouge pour le circuit
         _GraphicsPathSecteursRouge.Reset()
 
-        _IndexPointSubrillance = -1
+        _IndexPointSurbrillance = -1
         ' _IndexPointSelection starts at 0, so the first reset raises SelectionChange.
         IndexPointSelection = -1
         _DeplacementPointEnCours = False
@@ -826,18 +826,18 @@ Public Class CircuitControl
 
             ' Recherche d'un secteur drapeau déjà initialisé
             Dim IndexSecteur As Integer
-            Dim ValeurValide As Integer
+            Dim NombreSecteursExistants As Integer
             If _MesSecteursDrapeaux IsNot Nothing Then
-                ValeurValide = _MesSecteursDrapeaux.Length
+                NombreSecteursExistants = _MesSecteursDrapeaux.Length
             Else
-                ValeurValide = 0
+                NombreSecteursExistants = 0
             End If
 
             ' Création des nouveaux tableaux de drapeaux et de timers
             ReDim Preserve _MesSecteursDrapeaux(_MesPointsChronometrageVoiePrincipale.Length - 1)
             ReDim Preserve _MesSecteursDrapeauxTimer(_MesPointsChronometrageVoiePrincipale.Length - 1)
 
-            For IndexSecteur = ValeurValide To _MesSecteursDrapeaux.Length - 1
+            For IndexSecteur = NombreSecteursExistants To _MesSecteursDrapeaux.Length - 1
                 _MesSecteursDrapeaux(IndexSecteur) = -1
             Next
 
@@ -872,7 +872,7 @@ Public Class CircuitControl
             GraphicsPath.Dispose()
 
             ' Calcul des points entre les points inscrits dans l'objet Circuit
-            _MesPointsCalculesVoieStands = CalculerPointsVoie(PointsCalcules.ToArray)
+            _MesPointsCalculesVoieStands = CalculerPointsVoie(PointsCalcules)
 
             If _MonCircuit.VoieStandsSensHoraire <> _MonCircuit.SensHoraire Then
                 Array.Reverse(_MesPointsCalculesVoieStands)
@@ -1109,9 +1109,9 @@ Public Class CircuitControl
         ' count with those before T1. A slot stays Nothing when the last sector has no labels.
         Dim i As Integer
 
-        Dim MesPoints As New List(Of String)
+        Dim MesIntitules As New List(Of String)
         Dim IndexPointChrono1 As Integer = -1
-        Dim IndexPointChrono2 As Integer = 0
+        Dim IndexSecteur As Integer = 0
 
         For i = 0 To _MonCircuit.PointsVoiePrincipale.Count - 1
             If _MonCircuit.PointsVoiePrincipale(i).Chronometre = 1 AndAlso _
@@ -1127,11 +1127,11 @@ Public Class CircuitControl
             For i = (IndexPointChrono1 + 1) To _MonCircuit.PointsVoiePrincipale.Count - 1
                 If _MonCircuit.PointsVoiePrincipale(i).Chronometre <> 0 AndAlso _
                     _MonCircuit.PointsVoiePrincipale(i).Canal <> 0 Then
-                    _MesSecteursDrapeauxTexteLibre(IndexPointChrono2) = MesPoints.ToArray
-                    IndexPointChrono2 += 1
-                    MesPoints.Clear()
+                    _MesSecteursDrapeauxTexteLibre(IndexSecteur) = MesIntitules.ToArray
+                    IndexSecteur += 1
+                    MesIntitules.Clear()
                 ElseIf _MonCircuit.PointsVoiePrincipale(i).Intitule <> "" Then
-                    MesPoints.Add(_MonCircuit.PointsVoiePrincipale(i).Intitule)
+                    MesIntitules.Add(_MonCircuit.PointsVoiePrincipale(i).Intitule)
                 End If
             Next
 
@@ -1140,17 +1140,17 @@ Public Class CircuitControl
                 For i = 0 To IndexPointChrono1 - 1
                     If _MonCircuit.PointsVoiePrincipale(i).Chronometre <> 0 AndAlso _
                         _MonCircuit.PointsVoiePrincipale(i).Canal <> 0 Then
-                        _MesSecteursDrapeauxTexteLibre(IndexPointChrono2) = MesPoints.ToArray
-                        IndexPointChrono2 += 1
-                        MesPoints.Clear()
+                        _MesSecteursDrapeauxTexteLibre(IndexSecteur) = MesIntitules.ToArray
+                        IndexSecteur += 1
+                        MesIntitules.Clear()
                     ElseIf _MonCircuit.PointsVoiePrincipale(i).Intitule <> "" Then
-                        MesPoints.Add(_MonCircuit.PointsVoiePrincipale(i).Intitule)
+                        MesIntitules.Add(_MonCircuit.PointsVoiePrincipale(i).Intitule)
                     End If
                 Next
             End If
 
-            If MesPoints.Count <> 0 Then
-                _MesSecteursDrapeauxTexteLibre(IndexPointChrono2) = MesPoints.ToArray
+            If MesIntitules.Count <> 0 Then
+                _MesSecteursDrapeauxTexteLibre(IndexSecteur) = MesIntitules.ToArray
             End If
         End If
 
@@ -1168,24 +1168,24 @@ Public Class CircuitControl
 
     ' Fonction de recherche du point le plus proche d'un autre point
     Private Function CalculerPlusPetiteDistance(ByVal PointsVoieCalcules As PointF(), _
-                                                ByVal PointsVoie As PointF) As Integer
-        ' Returns the index of the calculated point nearest to PointsVoie, or -1 for an empty
+                                                ByVal PointVoie As PointF) As Integer
+        ' Returns the index of the calculated point nearest to PointVoie, or -1 for an empty
         ' array. An exact hit ends the search at the first match.
         Dim i As Integer
-        Dim PlusPetit As Integer
+        Dim IndexPlusProche As Integer
         Dim Distance As Double
         Dim PlusPetiteDistance As Double
 
-        PlusPetit = -1
+        IndexPlusProche = -1
         PlusPetiteDistance = Double.MaxValue
 
         For i = 0 To PointsVoieCalcules.Length - 1
-            Distance = CalculerDistancePoints(PointsVoieCalcules(i), PointsVoie)
+            Distance = CalculerDistancePoints(PointsVoieCalcules(i), PointVoie)
 
             If Distance < PlusPetiteDistance Then
                 ' pas le dernier point pour ne pas créer de problème dans le calcul des chrono 
-                If PlusPetit <> 0 OrElse i <> PointsVoieCalcules.Length - 1 Then
-                    PlusPetit = i
+                If IndexPlusProche <> 0 OrElse i <> PointsVoieCalcules.Length - 1 Then
+                    IndexPlusProche = i
                     PlusPetiteDistance = Distance
 
                     ' Si la distance est 0, alors arrêter le calcul, c'est le point trouvé
@@ -1196,7 +1196,7 @@ Public Class CircuitControl
             End If
         Next
 
-        Return PlusPetit
+        Return IndexPlusProche
     End Function
 
     ' Fonction de distance entre 2 points
@@ -1256,14 +1256,14 @@ Public Class CircuitControl
                 End If
 
                 ' Vérification du Height et Width du circuit
-                Dim RectangleFacesGraphicsPath As RectangleF = ObtenirRectangleGraphicsPath()
-                If Not RectangleFacesGraphicsPath.IsEmpty Then
-                    Taille = CInt(Math.Ceiling(RectangleFacesGraphicsPath.Right * _Zoom))
+                Dim RectangleGraphicsPath As RectangleF = ObtenirRectangleGraphicsPath()
+                If Not RectangleGraphicsPath.IsEmpty Then
+                    Taille = CInt(Math.Ceiling(RectangleGraphicsPath.Right * _Zoom))
                     If Taille > SizeDefilement.Width Then
                         SizeDefilement.Width = Taille
                     End If
 
-                    Taille = CInt(Math.Ceiling(RectangleFacesGraphicsPath.Bottom * _Zoom))
+                    Taille = CInt(Math.Ceiling(RectangleGraphicsPath.Bottom * _Zoom))
                     If Taille > SizeDefilement.Height Then
                         SizeDefilement.Height = Taille
                     End If
@@ -1286,7 +1286,7 @@ Public Class CircuitControl
         ' to the first. With Y pointing down as in GDI+, the square (0, 0), (10, 0), (10, 10), (0,
         ' 10) turns clockwise on screen and sums to −100.
         Dim i As Integer
-        Dim Somme As Single = CSng(0)
+        Dim Somme As Single = 0
         Dim EstSensHoraire As Boolean
 
         If PointsVoie.Count >= 2 Then
@@ -1339,10 +1339,10 @@ Public Class CircuitControl
     Private Sub AjouterPoint(ByVal Coordonnee As PointF)
         If _VoiePrincipale = True Then
             _MonCircuit.PointsVoiePrincipale.Add(New CircuitPoint(Coordonnee, _DessinerDroite, False))
-            _IndexPointSubrillance = _MonCircuit.PointsVoiePrincipale.Count - 1
+            _IndexPointSurbrillance = _MonCircuit.PointsVoiePrincipale.Count - 1
         Else
             _MonCircuit.PointsVoieStands.Add(New CircuitPoint(Coordonnee, _DessinerDroite, False))
-            _IndexPointSubrillance = _MonCircuit.PointsVoieStands.Count - 1
+            _IndexPointSurbrillance = _MonCircuit.PointsVoieStands.Count - 1
         End If
         IndexPointSelection = -1
 
@@ -1373,7 +1373,7 @@ Public Class CircuitControl
                     _MonCircuit.PointsVoieStands(Index).PointDroite, False))
             End If
 
-            _IndexPointSubrillance = Index
+            _IndexPointSurbrillance = Index
 
             CreerVoiesCircuit()
         End If
@@ -1389,7 +1389,7 @@ Public Class CircuitControl
         Dim i As Integer
         Dim Distance As Double
         Dim PlusPetiteDistance As Double = Double.MaxValue
-        Dim Range As Integer = -1
+        Dim IndexInsertion As Integer = -1
         Dim Points As List(Of CircuitPoint)
 
         If _VoiePrincipale = True Then
@@ -1404,46 +1404,46 @@ Public Class CircuitControl
                 Distance = CalculerDistancePoints(Points(i).Coordonnee, MonPoint)
                 If Distance < PlusPetiteDistance Then
                     PlusPetiteDistance = Distance
-                    Range = i
+                    IndexInsertion = i
                 End If
             Next
 
             ' On an open lane nothing is inserted before the first point, and a click near the
             ' last point inserts before it.
             If _MonCircuit.VoiePrincipaleFermer = False OrElse _VoiePrincipale = False Then
-                If Range = 0 Then
-                    Range += 1
-                ElseIf Range <> Points.Count - 1 Then
+                If IndexInsertion = 0 Then
+                    IndexInsertion += 1
+                ElseIf IndexInsertion <> Points.Count - 1 Then
                     ' Recherche si le point trouvé est le point avant ou après le point le plus proche
-                    If CalculerDistancePoints(Points(Range - 1).Coordonnee, MonPoint) > _
-                     CalculerDistancePoints(Points(Range - 1).Coordonnee, Points(Range).Coordonnee) Then
-                        Range += 1
+                    If CalculerDistancePoints(Points(IndexInsertion - 1).Coordonnee, MonPoint) > _
+                     CalculerDistancePoints(Points(IndexInsertion - 1).Coordonnee, Points(IndexInsertion).Coordonnee) Then
+                        IndexInsertion += 1
                     End If
                 End If
             Else
                 ' On a closed main lane, 0 stands for the closing segment, and InsererPoint then
                 ' appends the point at the end.
-                If Range = 0 Then
+                If IndexInsertion = 0 Then
                     ' Recherche si le point trouvé est le point avant ou après le point le plus proche
                     If CalculerDistancePoints(Points.Last.Coordonnee, MonPoint) > _
-                     CalculerDistancePoints(Points.Last.Coordonnee, Points(Range).Coordonnee) Then
-                        Range += 1
+                     CalculerDistancePoints(Points.Last.Coordonnee, Points(IndexInsertion).Coordonnee) Then
+                        IndexInsertion += 1
                     End If
                 Else
                     ' Recherche si le point trouvé est le point avant ou après le point le plus proche
-                    If CalculerDistancePoints(Points(Range - 1).Coordonnee, MonPoint) > _
-                     CalculerDistancePoints(Points(Range - 1).Coordonnee, Points(Range).Coordonnee) Then
-                        If Range <> Points.Count - 1 Then
-                            Range += 1
+                    If CalculerDistancePoints(Points(IndexInsertion - 1).Coordonnee, MonPoint) > _
+                     CalculerDistancePoints(Points(IndexInsertion - 1).Coordonnee, Points(IndexInsertion).Coordonnee) Then
+                        If IndexInsertion <> Points.Count - 1 Then
+                            IndexInsertion += 1
                         Else
-                            Range = 0
+                            IndexInsertion = 0
                         End If
                     End If
                 End If
             End If
         End If
 
-        Return Range
+        Return IndexInsertion
     End Function
 
     ' Déplacement d'un point
@@ -1529,7 +1529,7 @@ Public Class CircuitControl
         End If
     End Sub
 
-    Public Sub ModifierDispositonIntitulePointBoucleChronometrage(ByVal Disposition As EnumDispostion)
+    Public Sub ModifierDispositionIntitulePointBoucleChronometrage(ByVal Disposition As EnumDisposition)
         If _ModeEdition = True AndAlso _IndexPointSelection <> -1 Then
             If _VoiePrincipale = True Then
                 _MonCircuit.PointsVoiePrincipale(_IndexPointSelection).Disposition = Disposition
@@ -1569,7 +1569,7 @@ Public Class CircuitControl
             End If
 
             IndexPointSelection = -1
-            _IndexPointSubrillance = -1
+            _IndexPointSurbrillance = -1
             CreerVoiesCircuit()
         End If
     End Sub
@@ -1579,26 +1579,26 @@ Public Class CircuitControl
         Dim i As Integer
         Dim IndexPoint As Integer = -1
         Dim RectanglePoint As New RectangleF(0, 0, _TaillePointEdition, _TaillePointEdition)
-        Dim Point As List(Of CircuitPoint)
+        Dim Points As List(Of CircuitPoint)
         Dim DemiTaillePoint As New SizeF(RectanglePoint.Width / 2, RectanglePoint.Height / 2)
 
         If _VoiePrincipale = True Then
-            Point = _MonCircuit.PointsVoiePrincipale
+            Points = _MonCircuit.PointsVoiePrincipale
         Else
-            Point = _MonCircuit.PointsVoieStands
+            Points = _MonCircuit.PointsVoieStands
         End If
 
         ' Recherche du Point Surbrillance
-        For i = 0 To Point.Count - 1
-            RectanglePoint.Location = PointF.Subtract(Point(i).Coordonnee, DemiTaillePoint)
+        For i = 0 To Points.Count - 1
+            RectanglePoint.Location = PointF.Subtract(Points(i).Coordonnee, DemiTaillePoint)
             If RectanglePoint.Contains(_CoordonneeSouris) Then
                 IndexPoint = i
                 Exit For
             End If
         Next
 
-        If IndexPoint <> _IndexPointSubrillance Then
-            _IndexPointSubrillance = IndexPoint
+        If IndexPoint <> _IndexPointSurbrillance Then
+            _IndexPointSurbrillance = IndexPoint
             Invalidate()
         End If
     End Sub
@@ -1656,9 +1656,9 @@ Public Class CircuitControl
         End If
 
         If _ModeEdition = True AndAlso e.Button = Windows.Forms.MouseButtons.Left AndAlso _
-            _IndexPointSubrillance <> -1 Then
+            _IndexPointSurbrillance <> -1 Then
             _DeplacementPointEnCours = True
-            IndexPointSelection = _IndexPointSubrillance
+            IndexPointSelection = _IndexPointSurbrillance
         End If
 
         MyBase.OnMouseDown(e)
@@ -1666,7 +1666,7 @@ Public Class CircuitControl
 
     Protected Overrides Sub OnMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
         If _ModeEdition = True Then
-            Dim CoordonneeSurCircuit As PointF = TransformerCoordonneesDansMatrice(CType(e.Location, PointF), _
+            Dim CoordonneeSurCircuit As PointF = TransformerCoordonneesDansMatrice(e.Location, _
                 _Zoom, AutoScrollPosition.X / _Zoom, AutoScrollPosition.Y / _Zoom)
 
             If e.Button = Windows.Forms.MouseButtons.Left Then
@@ -1676,13 +1676,13 @@ Public Class CircuitControl
                 ' closes it.
                 If _PointDeplace = False Then
                     ' Ajouter un Point
-                    If (_IndexPointSubrillance = -1 AndAlso ((_VoiePrincipale = True AndAlso _
+                    If (_IndexPointSurbrillance = -1 AndAlso ((_VoiePrincipale = True AndAlso _
                             _MonCircuit.VoiePrincipaleFermer = False) OrElse (_VoiePrincipale = False AndAlso _
                             _DernierPointStandFermer = False))) Then
                         AjouterPoint(CoordonneeSurCircuit)
                     Else
                         ' Fermer voie principale
-                        If _IndexPointSubrillance = 0 AndAlso _VoiePrincipale = True AndAlso _
+                        If _IndexPointSurbrillance = 0 AndAlso _VoiePrincipale = True AndAlso _
                            _MonCircuit.VoiePrincipaleFermer = False AndAlso _
                            _MonCircuit.PointsVoiePrincipale.Count >= 3 Then
                             _MonCircuit.VoiePrincipaleFermer = True
@@ -1700,10 +1700,10 @@ Public Class CircuitControl
             ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
                 ' A right click on empty space inserts a point; on a hovered point it deletes that
                 ' point.
-                If _IndexPointSubrillance = -1 Then
+                If _IndexPointSurbrillance = -1 Then
                     InsererPoint(CoordonneeSurCircuit)
                 Else
-                    SupprimerPoint(_IndexPointSubrillance)
+                    SupprimerPoint(_IndexPointSurbrillance)
                 End If
             End If
         End If
@@ -1713,7 +1713,7 @@ Public Class CircuitControl
 
     Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
         If _ModeEdition = True Then
-            _CoordonneeSouris = TransformerCoordonneesDansMatrice(CType(e.Location, PointF), _
+            _CoordonneeSouris = TransformerCoordonneesDansMatrice(e.Location, _
                 _Zoom, AutoScrollPosition.X / _Zoom, AutoScrollPosition.Y / _Zoom)
 
             If _DeplacementPointEnCours = False Then
@@ -1760,7 +1760,7 @@ Public Class CircuitControl
 
             e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
 
-            Dim RectangleFacesGraphicsPath As RectangleF
+            Dim RectangleGraphicsPath As RectangleF
             Dim Zoom As Single
             ' Application des modifications d'affichage
             Dim Matrice As Matrix = New Matrix()
@@ -1785,19 +1785,19 @@ Public Class CircuitControl
             Else
                 e.Graphics.Clear(_CouleurFond)
 
-                RectangleFacesGraphicsPath = ObtenirRectangleGraphicsPath()
+                RectangleGraphicsPath = ObtenirRectangleGraphicsPath()
 
-                If RectangleFacesGraphicsPath.IsEmpty = False Then
+                If RectangleGraphicsPath.IsEmpty = False Then
                     ' Fit-to-window zoom with a 5 % margin, floored to hundredths. A 800 × 600
                     ' control with bounds of 400 × 500 gives min(1.90, 1.14) = 1.14. The
                     ' translation then centres the bounds in the control.
-                    Zoom = CSng(Math.Floor(Math.Min(Width * 0.95 / RectangleFacesGraphicsPath.Width * 100, _
-                        Height * 0.95 / RectangleFacesGraphicsPath.Height * 100)) / 100)
+                    Zoom = CSng(Math.Floor(Math.Min(Width * 0.95 / RectangleGraphicsPath.Width * 100, _
+                        Height * 0.95 / RectangleGraphicsPath.Height * 100)) / 100)
 
                     Matrice.Scale(Zoom, Zoom)
-                    Matrice.Translate(-RectangleFacesGraphicsPath.X + (Width - RectangleFacesGraphicsPath.Width _
-                        * Zoom) / 2 / Zoom, -RectangleFacesGraphicsPath.Y + (Height - _
-                        RectangleFacesGraphicsPath.Height * Zoom) / 2 / Zoom)
+                    Matrice.Translate(-RectangleGraphicsPath.X + (Width - RectangleGraphicsPath.Width _
+                        * Zoom) / 2 / Zoom, -RectangleGraphicsPath.Y + (Height - _
+                        RectangleGraphicsPath.Height * Zoom) / 2 / Zoom)
                     e.Graphics.Transform = Matrice
 
                     ' Dessin des voies
@@ -1831,12 +1831,12 @@ Public Class CircuitControl
             ' the first point is hovered, to preview closing. On the pit lane it shows only when
             ' no point is hovered.
             If _MonCircuit.VoiePrincipaleFermer = False AndAlso _DessinerLigneProchainPoint = True AndAlso _
-                _MonCircuit.PointsVoiePrincipale.Count > 0 AndAlso _IndexPointSubrillance <= 0 Then
+                _MonCircuit.PointsVoiePrincipale.Count > 0 AndAlso _IndexPointSurbrillance <= 0 Then
                 g.DrawLine(Pen, _MonCircuit.PointsVoiePrincipale.Last.Coordonnee, _CoordonneeSouris)
             End If
         Else
             If _DernierPointStandFermer = False AndAlso _DessinerLigneProchainPoint = True AndAlso _
-                _MonCircuit.PointsVoieStands.Count > 0 AndAlso _IndexPointSubrillance = -1 Then
+                _MonCircuit.PointsVoieStands.Count > 0 AndAlso _IndexPointSurbrillance = -1 Then
                 g.DrawLine(Pen, _MonCircuit.PointsVoieStands.Last.Coordonnee, _CoordonneeSouris)
             End If
         End If
@@ -1850,54 +1850,54 @@ Public Class CircuitControl
         Dim RectanglePoint As New RectangleF(0, 0, _TaillePointEdition, _TaillePointEdition)
         Dim DemiTaillePoint As New SizeF(RectanglePoint.Width / 2, RectanglePoint.Height / 2)
         Dim Brush As New SolidBrush(Color.Black)
-        Dim Point As List(Of CircuitPoint)
+        Dim Points As List(Of CircuitPoint)
         Dim Texte As String
         Dim TailleIntitule As SizeF
         Dim CoordonneeTexte As PointF
 
-        ' Takes its font family from _PoliceCarcatereVehicule, so TaillePointVehicule must be set
+        ' Takes its font family from _PoliceCaractereVehicule, so TaillePointVehicule must be set
         ' before the first paint, as the constructor does.
-        Dim PoliceIntitule As New Font(_PoliceCarcatereVehicule.FontFamily, _TaillePointEdition, FontStyle.Regular)
+        Dim PoliceIntitule As New Font(_PoliceCaractereVehicule.FontFamily, _TaillePointEdition, FontStyle.Regular)
 
         If _VoiePrincipale = True Then
-            Point = _MonCircuit.PointsVoiePrincipale
+            Points = _MonCircuit.PointsVoiePrincipale
         Else
-            Point = _MonCircuit.PointsVoieStands
+            Points = _MonCircuit.PointsVoieStands
         End If
 
         ' Gestion de point 
-        For i = 0 To Point.Count - 1
-            RectanglePoint.Location = PointF.Subtract(Point(i).Coordonnee, DemiTaillePoint)
+        For i = 0 To Points.Count - 1
+            RectanglePoint.Location = PointF.Subtract(Points(i).Coordonnee, DemiTaillePoint)
 
             ' Selection and hover draw a halo twice the dot diameter underneath the dot.
             If i = _IndexPointSelection Then
                 Brush.Color = _CouleurPointSelection
                 g.FillEllipse(Brush, RectangleF.Inflate(RectanglePoint, DemiTaillePoint.Width, _
                     DemiTaillePoint.Height))
-            ElseIf i = _IndexPointSubrillance Then
+            ElseIf i = _IndexPointSurbrillance Then
                 Brush.Color = _CouleurPointSurbrillance
                 g.FillEllipse(Brush, RectangleF.Inflate(RectanglePoint, DemiTaillePoint.Width, _
                     DemiTaillePoint.Height))
             End If
 
-            If Point(i).Intitule <> "" Then
-                Texte = Point(i).Intitule
+            If Points(i).Intitule <> "" Then
+                Texte = Points(i).Intitule
             Else
                 Texte = ""
             End If
 
             ' The label shows "(chrono / STA)" for canal 1 and "BOX" for canal 2. Higher canals
             ' show "Bnn", numbered from 1: canal 5 gives "B03".
-            If Point(i).Chronometre <> 0 AndAlso Point(i).Canal <> 0 Then
+            If Points(i).Chronometre <> 0 AndAlso Points(i).Canal <> 0 Then
                 Brush.Color = _CouleurPointChronometrageEdition
 
-                Texte += " (" & Point(i).Chronometre.ToString & " / "
-                If Point(i).Canal = 1 Then
+                Texte += " (" & Points(i).Chronometre.ToString & " / "
+                If Points(i).Canal = 1 Then
                     Texte += "STA)"
-                ElseIf Point(i).Canal = 2 Then
+                ElseIf Points(i).Canal = 2 Then
                     Texte += "BOX)"
                 Else
-                    Texte += "B" & (Point(i).Canal - 2).ToString("D2") & ")"
+                    Texte += "B" & (Points(i).Canal - 2).ToString("D2") & ")"
                 End If
             Else
                 Brush.Color = _CouleurPointTexteLibreEdition
@@ -1905,18 +1905,18 @@ Public Class CircuitControl
 
             If Texte <> "" Then
                 TailleIntitule = g.MeasureString(Texte, PoliceIntitule)
-                CoordonneeTexte = ObtenirCoordonneeIntitule(Point(i).Coordonnee, TailleIntitule, _
-                    Point(i).Disposition, _TaillePointChronometrage)
+                CoordonneeTexte = ObtenirCoordonneeIntitule(Points(i).Coordonnee, TailleIntitule, _
+                    Points(i).Disposition, _TaillePointChronometrage)
                 g.DrawString(Texte, PoliceIntitule, Brush, CoordonneeTexte)
             End If
 
             ' Dot colour priority is loop, then labelled point, then straight or curve. Closing
             ' points and joined end points override all of these.
-            If Point(i).Chronometre <> 0 AndAlso Point(i).Canal <> 0 Then
+            If Points(i).Chronometre <> 0 AndAlso Points(i).Canal <> 0 Then
                 Brush.Color = _CouleurPointChronometrageEdition
             ElseIf Texte <> "" Then
                 Brush.Color = _CouleurPointTexteLibreEdition
-            ElseIf Point(i).PointDroite = True Then
+            ElseIf Points(i).PointDroite = True Then
                 Brush.Color = _CouleurPointDroite
             Else
                 Brush.Color = _CouleurPointCourbe
@@ -1924,7 +1924,7 @@ Public Class CircuitControl
 
             If (_VoiePrincipale = True AndAlso _MonCircuit.VoiePrincipaleFermer = True AndAlso i = 0) OrElse _
                 (_VoiePrincipale = False AndAlso ((i = 0 AndAlso _PremierPointStandFermer = True) OrElse _
-                (i = Point.Count - 1 AndAlso _DernierPointStandFermer = True))) Then
+                (i = Points.Count - 1 AndAlso _DernierPointStandFermer = True))) Then
                 Brush.Color = _CouleurPremierDernierPoint
             End If
 
@@ -1976,7 +1976,7 @@ Public Class CircuitControl
         Pen = New Pen(_CouleurVoiePrincipale, 3 / Zoom)
 
         ' Gestion de l'affichage des noms des voies
-        Dim PoliceIntitule As New Font(_PoliceCarcatereVehicule.FontFamily, _TaillePointChronometrage / _
+        Dim PoliceIntitule As New Font(_PoliceCaractereVehicule.FontFamily, _TaillePointChronometrage / _
             Zoom, FontStyle.Regular)
 
         Dim TailleIntitule As SizeF
@@ -2056,8 +2056,8 @@ Public Class CircuitControl
         ' Gestion du numéro de véhicule
         Dim CoordonneeVehicule As PointF
 
-        Dim PoliceVehicule As New Font(_PoliceCarcatereVehicule.FontFamily, _PoliceCarcatereVehicule.Size / Zoom, _
-            _PoliceCarcatereVehicule.Style)
+        Dim PoliceVehicule As New Font(_PoliceCaractereVehicule.FontFamily, _PoliceCaractereVehicule.Size / Zoom, _
+            _PoliceCaractereVehicule.Style)
 
         Dim TailleCanal As Integer = 0
         Dim TempsPassage As TimeSpan
@@ -2195,35 +2195,35 @@ Public Class CircuitControl
     End Sub
 
     Private Function ObtenirCoordonneeIntitule(ByVal CoordonneePoint As PointF, ByVal TailleIntitule As SizeF, _
-                                               ByVal Disposition As EnumDispostion, _
+                                               ByVal Disposition As EnumDisposition, _
                                                ByVal TaillePointChronometrage As Single) As PointF
         ' Offsets scale with the dot size so labels clear the dot. A Disposition outside the enum
         ' leaves Position at (0, 0).
         Dim Position As PointF
 
         Select Case Disposition
-            Case EnumDispostion.Gauche
+            Case EnumDisposition.Gauche
                 Position = New PointF(CoordonneePoint.X - TaillePointChronometrage * 2 - TailleIntitule.Width, _
                     CoordonneePoint.Y - TailleIntitule.Height / 2)
-            Case EnumDispostion.HautGauche
+            Case EnumDisposition.HautGauche
                 Position = New PointF(CoordonneePoint.X - TaillePointChronometrage / 2 - TailleIntitule.Width, _
                     CoordonneePoint.Y - TailleIntitule.Height * 2)
-            Case EnumDispostion.Haut
+            Case EnumDisposition.Haut
                 Position = New PointF(CoordonneePoint.X - TailleIntitule.Width / 2, _
                     CoordonneePoint.Y - TailleIntitule.Height * 2)
-            Case EnumDispostion.HautDroite
+            Case EnumDisposition.HautDroite
                 Position = New PointF(CoordonneePoint.X + TaillePointChronometrage, _
                     CoordonneePoint.Y - TailleIntitule.Height * 2)
-            Case EnumDispostion.Droite
+            Case EnumDisposition.Droite
                 Position = New PointF(CoordonneePoint.X + TaillePointChronometrage * 2, _
                     CoordonneePoint.Y - TailleIntitule.Height / 2)
-            Case EnumDispostion.BasDroite
+            Case EnumDisposition.BasDroite
                 Position = New PointF(CoordonneePoint.X + TaillePointChronometrage, _
                     CoordonneePoint.Y + TailleIntitule.Height)
-            Case EnumDispostion.Bas
+            Case EnumDisposition.Bas
                 Position = New PointF(CoordonneePoint.X - TailleIntitule.Width / 2, _
                     CoordonneePoint.Y + TailleIntitule.Height)
-            Case EnumDispostion.BasGauche
+            Case EnumDisposition.BasGauche
                 Position = New PointF(CoordonneePoint.X - TaillePointChronometrage / 2 - TailleIntitule.Width, _
                     CoordonneePoint.Y + TailleIntitule.Height)
         End Select
@@ -2709,9 +2709,9 @@ Public Class CircuitControl
         Handles _MonTimerSecteur.Elapsed
         Dim i As Integer
         Dim RestartTimer As Boolean
-        Dim CalculerPointsDrapeauSecteur As Boolean
+        Dim RecalculerDrapeaux As Boolean
         RestartTimer = False
-        CalculerPointsDrapeauSecteur = False
+        RecalculerDrapeaux = False
 
         For i = 0 To _MesSecteursDrapeauxTimer.Length - 1
             If _MesSecteursDrapeauxTimer(i) > 0 Then
@@ -2722,14 +2722,14 @@ Public Class CircuitControl
                 If _MesSecteursDrapeauxTimer(i) <> 0 Then
                     RestartTimer = True
                 Else
-                    CalculerPointsDrapeauSecteur = True
+                    RecalculerDrapeaux = True
                     _MesSecteursDrapeaux(i) = -1
                 End If
             End If
         Next i
 
-        If CalculerPointsDrapeauSecteur = True Then
-            Me.CalculerPointsDrapeauSecteur()
+        If RecalculerDrapeaux = True Then
+            CalculerPointsDrapeauSecteur()
         End If
 
         If RestartTimer = True Then
@@ -2754,7 +2754,7 @@ Public Class CircuitControl
             If NumeroSecteur = 0 OrElse NumeroSecteur = 254 Then
                 For i = 0 To _MesSecteursDrapeaux.Length - 1
                     _MesSecteursDrapeaux(i) = Drapeau
-                    If Drapeau = 0 Then
+                    If Drapeau = EnumDrapeaux.DrapeauVert Then
                         _MesSecteursDrapeauxTimer(i) = TEMPS_DRAPEAU_VERT
                         RestartTimer = True
                     Else
@@ -2763,7 +2763,7 @@ Public Class CircuitControl
                 Next
             Else
                 _MesSecteursDrapeaux(NumeroSecteur - 1) = Drapeau
-                If Drapeau = 0 Then
+                If Drapeau = EnumDrapeaux.DrapeauVert Then
                     _MesSecteursDrapeauxTimer(NumeroSecteur - 1) = TEMPS_DRAPEAU_VERT
                     RestartTimer = True
                 Else
@@ -2842,16 +2842,15 @@ Public Class CircuitControl
                 End If
             End If
 
-            ' 0, 1 and 2 are the values of DrapeauVert, DrapeauJaune and DrapeauRouge.
-            If _MesSecteursDrapeaux(i) = 0 Then
+            If _MesSecteursDrapeaux(i) = EnumDrapeaux.DrapeauVert Then
                 ' StartFigure stops two sectors of the same colour from being joined by a line
                 ' across the track.
                 _GraphicsPathSecteursVert.StartFigure()
                 _GraphicsPathSecteursVert.AddLines(PointsCalcules)
-            ElseIf _MesSecteursDrapeaux(i) = 1 Then
+            ElseIf _MesSecteursDrapeaux(i) = EnumDrapeaux.DrapeauJaune Then
                 _GraphicsPathSecteursJaune.StartFigure()
                 _GraphicsPathSecteursJaune.AddLines(PointsCalcules)
-            ElseIf _MesSecteursDrapeaux(i) = 2 Then
+            ElseIf _MesSecteursDrapeaux(i) = EnumDrapeaux.DrapeauRouge Then
                 _GraphicsPathSecteursRouge.StartFigure()
                 _GraphicsPathSecteursRouge.AddLines(PointsCalcules)
             End If
@@ -2994,7 +2993,7 @@ Public Class CircuitControl
         Public Canal As Integer
 
         Public Intitule As String
-        Public Disposition As EnumDispostion
+        Public Disposition As EnumDisposition
 
         Public Sub New()
         End Sub
@@ -3007,7 +3006,7 @@ Public Class CircuitControl
             Canal = 0
 
             Intitule = ""
-            Disposition = EnumDispostion.Haut
+            Disposition = EnumDisposition.Haut
         End Sub
 
         Public Overrides Function Equals(ByVal obj As Object) As Boolean
@@ -3041,13 +3040,13 @@ Public Class CircuitControl
         Public Index As Integer
 
         Public Intitule As String
-        Public Disposition As EnumDispostion
+        Public Disposition As EnumDisposition
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal Chronometre As Integer, ByVal Canal As Integer, ByVal Coordonnee As PointF, _
-                       ByVal Index As Integer, ByVal Intitule As String, ByVal Disposition As EnumDispostion)
+                       ByVal Index As Integer, ByVal Intitule As String, ByVal Disposition As EnumDisposition)
             Me.Chronometre = Chronometre
             Me.Canal = Canal
             Me.Coordonnee = Coordonnee
@@ -3058,7 +3057,7 @@ Public Class CircuitControl
         End Sub
     End Class
 
-    Public Enum EnumDispostion
+    Public Enum EnumDisposition
         Gauche
         HautGauche
         Haut

@@ -1268,7 +1268,7 @@ Public Class FormMain
 
         For i = 0 To tsddbDisposition.DropDownItems.Count - 1
             ' The item position is compared with the numeric disposition, so the designer order of
-            ' the eight items must follow EnumDispostion.
+            ' the eight items must follow EnumDisposition.
             If i = MonControlCircuit.PointSelectionne.Disposition Then
                 DirectCast(tsddbDisposition.DropDownItems(i), ToolStripMenuItem).Checked = True
             Else
@@ -1280,21 +1280,21 @@ Public Class FormMain
     Private Sub tsmiDispositionGauche_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmiDispositionGauche.Click, tsmiDispositionHautGauche.Click, tsmiDispositionHaut.Click, tsmiDispositionHautDroite.Click, tsmiDispositionDroite.Click, tsmiDispositionBas.Click, tsmiDispositionBasGauche.Click, tsmiDispositionBasDroite.Click
 
         If sender Is tsmiDispositionGauche Then
-            MonControlCircuit.ModifierDispositonIntitulePointBoucleChronometrage(CircuitControl.EnumDispostion.Gauche)
+            MonControlCircuit.ModifierDispositionIntitulePointBoucleChronometrage(CircuitControl.EnumDisposition.Gauche)
         ElseIf sender Is tsmiDispositionHautGauche Then
-            MonControlCircuit.ModifierDispositonIntitulePointBoucleChronometrage(CircuitControl.EnumDispostion.HautGauche)
+            MonControlCircuit.ModifierDispositionIntitulePointBoucleChronometrage(CircuitControl.EnumDisposition.HautGauche)
         ElseIf sender Is tsmiDispositionHaut Then
-            MonControlCircuit.ModifierDispositonIntitulePointBoucleChronometrage(CircuitControl.EnumDispostion.Haut)
+            MonControlCircuit.ModifierDispositionIntitulePointBoucleChronometrage(CircuitControl.EnumDisposition.Haut)
         ElseIf sender Is tsmiDispositionHautDroite Then
-            MonControlCircuit.ModifierDispositonIntitulePointBoucleChronometrage(CircuitControl.EnumDispostion.HautDroite)
+            MonControlCircuit.ModifierDispositionIntitulePointBoucleChronometrage(CircuitControl.EnumDisposition.HautDroite)
         ElseIf sender Is tsmiDispositionDroite Then
-            MonControlCircuit.ModifierDispositonIntitulePointBoucleChronometrage(CircuitControl.EnumDispostion.Droite)
+            MonControlCircuit.ModifierDispositionIntitulePointBoucleChronometrage(CircuitControl.EnumDisposition.Droite)
         ElseIf sender Is tsmiDispositionBasDroite Then
-            MonControlCircuit.ModifierDispositonIntitulePointBoucleChronometrage(CircuitControl.EnumDispostion.BasDroite)
+            MonControlCircuit.ModifierDispositionIntitulePointBoucleChronometrage(CircuitControl.EnumDisposition.BasDroite)
         ElseIf sender Is tsmiDispositionBas Then
-            MonControlCircuit.ModifierDispositonIntitulePointBoucleChronometrage(CircuitControl.EnumDispostion.Bas)
+            MonControlCircuit.ModifierDispositionIntitulePointBoucleChronometrage(CircuitControl.EnumDisposition.Bas)
         ElseIf sender Is tsmiDispositionBasGauche Then
-            MonControlCircuit.ModifierDispositonIntitulePointBoucleChronometrage(CircuitControl.EnumDispostion.BasGauche)
+            MonControlCircuit.ModifierDispositionIntitulePointBoucleChronometrage(CircuitControl.EnumDisposition.BasGauche)
         End If
 
         ActiverMenuDessin()
@@ -1600,7 +1600,7 @@ Public Class FormMain
                                             ' text. CType on a non-numeric string throws, which
                                             ' ends this pass in the outer handler, where the frame
                                             ' is dropped.
-                                            Point.Disposition = CType(TabDonnees(11 + CumulValeurs), CircuitControl.EnumDispostion)
+                                            Point.Disposition = CType(TabDonnees(11 + CumulValeurs), CircuitControl.EnumDisposition)
 
                                             ' Ajoute le point
                                             _MonCircuit.PointsVoiePrincipale.Add(Point)
@@ -1618,7 +1618,7 @@ Public Class FormMain
                                             Integer.TryParse(TabDonnees(8 + CumulValeurs), Point.Canal)
                                             Boolean.TryParse(TabDonnees(9 + CumulValeurs), Point.PointDroite)
                                             Point.Intitule = TabDonnees(10 + CumulValeurs)
-                                            Point.Disposition = CType(TabDonnees(11 + CumulValeurs), CircuitControl.EnumDispostion)
+                                            Point.Disposition = CType(TabDonnees(11 + CumulValeurs), CircuitControl.EnumDisposition)
 
                                             ' Ajoute le point
                                             _MonCircuit.PointsVoieStands.Add(Point)
