@@ -86,14 +86,14 @@ Public Class FormCircuit
             ' The items are file names without extension, so the text rebuilds the path; an
             ' unreadable file is previewed as an empty circuit rather than keeping the previous
             ' one.
-            Dim Tmp As CircuitControl.Circuit = SerialiserXml.Lire(_RepertoireCircuit & "\" & cldCircuit.Text & ".xml", GetType(CircuitControl.Circuit))
+            Dim MonCircuit As CircuitControl.Circuit = SerialiserXml.Lire(_RepertoireCircuit & "\" & cldCircuit.Text & ".xml", GetType(CircuitControl.Circuit))
 
-            If Tmp Is Nothing Then
-                Tmp = New CircuitControl.Circuit
+            If MonCircuit Is Nothing Then
+                MonCircuit = New CircuitControl.Circuit
             End If
-            MonControlCircuit.AfficherCircuit(Tmp, False)
+            MonControlCircuit.AfficherCircuit(MonCircuit, False)
 
-            ' Read from the control after AfficherCircuit, not from Tmp.
+            ' Read from the control after AfficherCircuit, not from MonCircuit.
             If MonControlCircuit.SensHoraire Then
                 lblSensHoraire.Text = My.Resources.lang.SensHoraire & " : " & My.Resources.lang.Oui
             Else

@@ -313,8 +313,8 @@ Public Class FormMain
         tsddbBouclesChronometrage.Text = My.Resources.lang.BouclesIntermediaires
         tsddbBouclesChronometrage.DropDownItems(0).Text = My.Resources.lang.Aucun
         ' Items 1 to 9 are the chronometer sub-menus built by CreerMenuBouclesChronometrage, which
-        ' must run first. Item 0 is "none". The fixed 9 must follow NOMBRE_CHRONOMETRES.
-        For i = 1 To 9
+        ' must run first. Item 0 is "none".
+        For i = 1 To NOMBRE_CHRONOMETRES
             tsddbBouclesChronometrage.DropDownItems(i).Text = My.Resources.lang.Chronometres & " " & i.ToString
         Next
 
@@ -546,7 +546,7 @@ Public Class FormMain
 
     End Sub
 
-    Private Sub tsmiEdition_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbEdition.Click
+    Private Sub tsbEdition_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbEdition.Click
         MonControlCircuit.ModeEdition = Not MonControlCircuit.ModeEdition
         ActiverMenuDessin()
     End Sub
@@ -659,17 +659,17 @@ Public Class FormMain
     ''' <remarks></remarks>
     Private Sub AjouterVehicule(ByVal Chronometre As Integer, ByVal Canal As Integer, ByVal Numero As String)
         Dim Colonne As Integer
-        Dim former As Boolean
+        Dim VoiePrincipale As Boolean
 
         ' With no columns (no sectors, or edit mode) vehicles appear only on the circuit, not in
         ' the grid.
         If dgvClassement.ColumnCount <> 0 Then
-            Colonne = MonControlCircuit.RechercherPointChronometrage(Chronometre, Canal, former)
+            Colonne = MonControlCircuit.RechercherPointChronometrage(Chronometre, Canal, VoiePrincipale)
             ' -1 means no timing point matches; the grid is then left untouched.
             If Colonne <> -1 Then
-                ' When former is False, a result of 0 goes to the last column (pit lane) and any
-                ' other result to column 0.
-                If Not former Then
+                ' When VoiePrincipale is False, a result of 0 goes to the last column (pit lane)
+                ' and any other result to column 0.
+                If Not VoiePrincipale Then
                     If Colonne = 0 Then
                         Colonne = dgvClassement.ColumnCount - 1
                     Else
@@ -878,7 +878,7 @@ Public Class FormMain
         flpPanel.Clear()
     End Sub
 
-    Private Sub AjouterBoutonDrapeau(ByVal flpPanel As FlowLayoutPanel, ByVal Nom As String, ByVal Texte As String, ByVal Drapeau As CircuitControl.EnumDrapeaux)
+    Private Sub AjouterBoutonDrapeau(ByVal flp As FlowLayoutPanel, ByVal Nom As String, ByVal Texte As String, ByVal Drapeau As CircuitControl.EnumDrapeaux)
         Dim btn As Button
 
         btn = New Button()
@@ -904,10 +904,10 @@ Public Class FormMain
         btn.Size = New Drawing.Size(LARGEUR_DRAPEAU, HAUTEUR_DRAPEAU)
         btn.Margin = New Padding(0, 1, 0, 0)
 
-        flpPanel.Controls.Add(btn)
+        flp.Controls.Add(btn)
         ' The handler is attached through a lookup by name, so names must be unique within a
         ' panel.
-        AddHandler flpPanel.Controls(btn.Name).Click, AddressOf DrapeauxClick
+        AddHandler flp.Controls(btn.Name).Click, AddressOf DrapeauxClick
     End Sub
 
 
@@ -1009,16 +1009,16 @@ Public Class FormMain
                     ' free-text button is sent but not drawn here.
                     If Couleur = CircuitControl.EnumDrapeaux.Aucun Then
                         ' Tester si tous les boutons sont vert
-                        Dim mon_test As Boolean = True
+                        Dim TousVerts As Boolean = True
                         For j = 0 To flpPanel(NumeroSecteur).Controls.Count - 1
                             If flpPanel(NumeroSecteur).Controls(j).Name.StartsWith("btDrapeauTexteLibre") Then
                                 btn = CType(flpPanel(NumeroSecteur).Controls(j), System.Windows.Forms.Button)
                                 If CType(btn.Tag, CircuitControl.EnumDrapeaux) = CircuitControl.EnumDrapeaux.Aucun Then
-                                    mon_test = False
+                                    TousVerts = False
                                 End If
                             End If
                         Next
-                        If mon_test Then
+                        If TousVerts Then
                             MonControlCircuit.DrapeauSecteur(Couleur, NumeroSecteur)
                         End If
                     End If
@@ -1472,7 +1472,7 @@ Public Class FormMain
         Dim NumeroPoint As Integer, CumulValeurs As Integer
         Dim Point As CircuitControl.CircuitPoint
 
-        Dim NewMaj As Boolean = False
+        Dim MajLog As Boolean = False
         Dim MajSuivi As Boolean = False
         Dim MajGrille As Boolean = False
         Dim MajCircuit As Boolean = False
@@ -1680,7 +1680,7 @@ Public Class FormMain
                                     MajSuivi = True
                                     ' Clearing all vehicles also writes a separator line into the
                                     ' day's action log.
-                                    NewMaj = True
+                                    MajLog = True
 
                                     ' Supprimer tous les véhicules
                                     dgvClassement.RowCount = 0
@@ -1736,7 +1736,7 @@ Public Class FormMain
                     RafraichirGrille()
                 End If
 
-                If NewMaj Then
+                If MajLog Then
                     LogActions("***************")
                 End If
             End If

@@ -80,7 +80,7 @@ Public Class FormOptions
         End If
     End Sub
 
-    Private Sub btRepertoireCircuitSupprimer_Click(sender As System.Object, e As System.EventArgs) Handles btRepertoireCircuitsSupprimer.Click
+    Private Sub btRepertoireCircuitsSupprimer_Click(sender As System.Object, e As System.EventArgs) Handles btRepertoireCircuitsSupprimer.Click
         txtRepertoireCircuits.Text = ""
     End Sub
 
