@@ -29,7 +29,7 @@ Public Class CRC
 	''' <param name="IndexFin">Index du dernier octet à calculer du tableau d'octets</param>
 	''' <returns>CRC 16 bits calculé</returns>
 	Public Shared Function CalculerCrc(ByVal Donnees() As Byte, ByVal Polynome As UInt32, ByVal Initialisation As UInt32, Optional ByVal IndexDebut As Integer = -1, Optional ByVal IndexFin As Integer = -1) As UInt32
-		Dim CRC16 As UInt32, i As Integer, j As Integer, BitClock As UInt32
+		Dim CRC16 As UInt32, i As Integer, j As Integer, Octet As UInt32
 
 		' -1 selects the first or last byte, and IndexFin is inclusive. An empty array with
 		' the defaults runs no loop and returns Initialisation masked to 16 bits.
@@ -38,9 +38,9 @@ Public Class CRC
 
 		CRC16 = Initialisation And &HFFFFUL
 		For i = IndexDebut To IndexFin
-			BitClock = Donnees(i)
+			Octet = Donnees(i)
 			' Décalage vers le bit poids fort
-			CRC16 = CRC16 Xor (BitClock << 8)
+			CRC16 = CRC16 Xor (Octet << 8)
 			For j = 0 To 7
 				If (CRC16 And &H8000UL) <> 0 Then
 					' Polynome is the 16-bit form without the x^16 term, which the mask below

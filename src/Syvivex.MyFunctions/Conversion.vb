@@ -136,7 +136,7 @@ Public Class Conversion
 					If Debut = -1 Then
 						' Le premier motif du format a été trouvé
 						Debut = I
-						Valeur = Math.Floor(Temps.Minutes)
+						Valeur = Temps.Minutes
 						CaractereMotif = "m"c
 					End If
 				ElseIf Chaine.Chars(I) = "s"c Then
@@ -145,7 +145,7 @@ Public Class Conversion
 					If Debut = -1 Then
 						' Le premier motif du format a été trouvé
 						Debut = I
-						Valeur = Math.Floor(Temps.Seconds)
+						Valeur = Temps.Seconds
 						CaractereMotif = "s"c
 					End If
 				ElseIf Chaine.Chars(I) = "f"c Then
@@ -156,7 +156,7 @@ Public Class Conversion
 						Debut = I
 						' This is the fraction of a second in 100 ns ticks, always below
 						' 10,000,000.
-						Valeur = Temps.Ticks Mod 10000000
+						Valeur = Temps.Ticks Mod TimeSpan.TicksPerSecond
 						CaractereMotif = "f"c
 					End If
 				ElseIf Chaine.Chars(I) = "["c Then
@@ -250,7 +250,7 @@ Public Class Conversion
 	''' <param name="Texte">Texte à analyser</param>
 	''' <returns>Nombre entier extrait du texte ou 0 si aucun nombre trouvé</returns>
 	''' <remarks>
-	''' Néccessité d'utiliser cette fonction est le fait que la propriété "Default" ou "Method" de _
+	''' Néccessité d'utiliser cette fonction est le fait que la propriété "KeyCode" ou "KeyValue" de _
 	''' "System.Windows.Forms.KeyEventArgs" ne donne pas le chiffre des touches du pavé numérique si _
 	''' "Verr. Num." est activée
 	''' </remarks>

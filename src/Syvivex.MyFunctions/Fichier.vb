@@ -124,7 +124,7 @@ Public Class Fichier
 	''' <param name="TriAscendant">True pour un tri croissant, false pour un tri décroissant</param>
 	''' <returns>Tableau trié</returns>
 	Public Shared Function TrierFichiersParNom(ByVal Fichiers() As String, ByVal TriAscendant As Boolean) As String()
-		Dim Tamponne As String
+		Dim NomTampon As String
 
 		' The array is sorted in place and the same array is returned; Nothing comes back as
 		' Nothing.
@@ -133,7 +133,7 @@ Public Class Fichier
 				For J As Integer = I + 1 To Fichiers.Length - 1
 					' The comparison ignores case and uses the current culture.
 					If String.Compare(Fichiers(I), Fichiers(J), True) > 0 Then
-						Tamponne = Fichiers(I) : Fichiers(I) = Fichiers(J) : Fichiers(J) = Tamponne
+						NomTampon = Fichiers(I) : Fichiers(I) = Fichiers(J) : Fichiers(J) = NomTampon
 					End If
 				Next
 			Next

@@ -228,7 +228,7 @@ Public Class FTP
     ''' </summary>
     Private Sub ThreadEnvoyerFichiers()
         Dim CodeRetour As Integer
-        Dim TailleBuffer(TAILLE_BUFFER - 1) As Byte
+        Dim Buffer(TAILLE_BUFFER - 1) As Byte
         Dim DernierTransfertProgression As Date = Nothing
         Dim FichierSource As IO.FileStream = Nothing
 
@@ -304,9 +304,9 @@ Public Class FTP
                 ' file fails after the remote request has started.
                 Dim RequestStream As IO.Stream = MaConnexion.GetRequestStream()
                 FichierSource = New IO.FileStream(_FichierSource(Index), FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-                NombreOctetsLus = FichierSource.Read(TailleBuffer, 0, TailleBuffer.Length)
+                NombreOctetsLus = FichierSource.Read(Buffer, 0, Buffer.Length)
                 Do While (NombreOctetsLus <> 0)
-                    RequestStream.Write(TailleBuffer, 0, NombreOctetsLus)
+                    RequestStream.Write(Buffer, 0, NombreOctetsLus)
                     TotalEnvoye += NombreOctetsLus
 
                     'Vérifier si l'envoi doit être annulé
@@ -332,7 +332,7 @@ Public Class FTP
                     End If
 
                     'Lire le prochain bloc pour l'envoi
-                    NombreOctetsLus = FichierSource.Read(TailleBuffer, 0, TailleBuffer.Length)
+                    NombreOctetsLus = FichierSource.Read(Buffer, 0, Buffer.Length)
                 Loop
 
                 'Terminer l'envoi
@@ -401,13 +401,13 @@ Public Class FTP
     ''' </summary>
     Private Sub ThreadTelechargerFichiers()
         Dim CodeRetour As Integer
-        Dim TailleBuffer(TAILLE_BUFFER - 1) As Byte
+        Dim Buffer(TAILLE_BUFFER - 1) As Byte
         Dim DernierTransfertProgression As Date
 
         Dim MaConnexion As Net.FtpWebRequest = Nothing
         Dim ReponseServeur As Net.FtpWebResponse
         Dim FluxEntrant As IO.Stream
-        Dim FichierDestinnation As IO.FileStream = Nothing
+        Dim FichierDestination As IO.FileStream = Nothing
 
         Dim Index, IndexInfo As Integer
         Dim NombreOctetsLus As Integer
@@ -458,12 +458,12 @@ Public Class FTP
                 FluxEntrant = ReponseServeur.GetResponseStream()
                 ' FileMode.Create truncates any existing local file. Downloads use no
                 ' temporary name, so a cancelled download leaves a partial local file.
-                FichierDestinnation = New IO.FileStream(_FichierDestination(Index), FileMode.Create)
+                FichierDestination = New IO.FileStream(_FichierDestination(Index), FileMode.Create)
 
                 'Lire le premier bloc
-                NombreOctetsLus = FluxEntrant.Read(TailleBuffer, 0, TailleBuffer.Length)
+                NombreOctetsLus = FluxEntrant.Read(Buffer, 0, Buffer.Length)
                 Do While (NombreOctetsLus <> 0)
-                    FichierDestinnation.Write(TailleBuffer, 0, NombreOctetsLus)
+                    FichierDestination.Write(Buffer, 0, NombreOctetsLus)
                     TotalTelecharge += NombreOctetsLus
 
                     'Vérifier si le téléchargement doit être annulé
@@ -485,14 +485,14 @@ Public Class FTP
                     End If
 
                     'Lire le prochain bloc pour le téléchargement
-                    NombreOctetsLus = FluxEntrant.Read(TailleBuffer, 0, TailleBuffer.Length)
+                    NombreOctetsLus = FluxEntrant.Read(Buffer, 0, Buffer.Length)
                 Loop
 
                 'Terminer le téléchargement
                 CodeRetour = CInt(ReponseServeur.StatusCode)
                 ' The status code is read after the data has been drained.
                 BuilderResultat.AppendLine("[" & CStr(CodeRetour) & "] DownloadFile > " & _FichierSource(Index))
-                FichierDestinnation.Close()
+                FichierDestination.Close()
                 FluxEntrant.Close()
                 ReponseServeur.Close()
                 If _AnnulerTransfert Then Exit For
@@ -507,7 +507,7 @@ Public Class FTP
             ' Closes the connections of a request left open by the failure.
             If MaConnexion IsNot Nothing Then MaConnexion.Abort()
         Finally
-            If FichierDestinnation IsNot Nothing Then FichierDestinnation.Close()
+            If FichierDestination IsNot Nothing Then FichierDestination.Close()
         End Try
 
         'Terminer le thread
@@ -562,8 +562,7 @@ Public Class FTP
         'Since thread could be close when closing windows...
         If _MonThreadFtp IsNot Nothing AndAlso _MonThreadFtp.IsAlive Then
             _AnnulerTransfert = True
-            Dim Resultat As Boolean = _MonThreadFtp.Join(2000)
-            If Not Resultat Then
+            If Not _MonThreadFtp.Join(2000) Then
                 _MonThreadFtp.Abort()
                 _MonThreadFtp.Join()
                 ' The abort is raised again after the thread's catch, past the line that clears the flag.
@@ -580,7 +579,7 @@ Public Class FTP
     Private Function ListerFichiers(ByVal RepertoireDistant As String, ByVal ModeDetail As Boolean) As FtpInfoFichier()
         Dim Buffer(TAILLE_BUFFER - 1) As Byte
         Dim CodeRetour, Index As Integer
-        Dim OctetLus As Integer
+        Dim NombreOctetsLus As Integer
 
         Dim MaConnexion As Net.FtpWebRequest
         Dim ReponseServeur As Net.FtpWebResponse
@@ -603,16 +602,16 @@ Public Class FTP
 
             'Récupérer le contenu de la réponse FTP
             Dim Reponse As IO.Stream = ReponseServeur.GetResponseStream()
-            OctetLus = Reponse.Read(Buffer, 0, Buffer.Length)
-            Do While (OctetLus <> 0)
+            NombreOctetsLus = Reponse.Read(Buffer, 0, Buffer.Length)
+            Do While (NombreOctetsLus <> 0)
                 ' Encoding.Default is the system ANSI code page. Each 2048-byte block is
                 ' decoded separately.
-                ReponseTexte = ReponseTexte.Append(Text.Encoding.Default.GetString(Buffer, 0, OctetLus))
+                ReponseTexte = ReponseTexte.Append(Text.Encoding.Default.GetString(Buffer, 0, NombreOctetsLus))
 
                 If _AnnulerTransfert Then
                     Exit Do
                 End If
-                OctetLus = Reponse.Read(Buffer, 0, Buffer.Length)
+                NombreOctetsLus = Reponse.Read(Buffer, 0, Buffer.Length)
             Loop
             CodeRetour = CInt(ReponseServeur.StatusCode)
             Reponse.Close()

@@ -54,8 +54,7 @@ Public Class Image
             ' result is copied once more. Invalid Base64 or image data leaves Source as Nothing.
             Try
                 'Convertir le résultat en Byte() et ensuite en Bitmap.
-                Dim Resultat() As Byte = Convert.FromBase64String(value)
-                Dim ResultatBitmap As Bitmap = ConvertirBitmap(Resultat)
+                Dim ResultatBitmap As Bitmap = ConvertirBitmap(Convert.FromBase64String(value))
 
                 'Modifier la source sans disposer le Bitmap de destination...
                 _Source = New Bitmap(ResultatBitmap)
@@ -271,10 +270,10 @@ Public Class Image
     'si la couleur de fond contraste à obtenir est soit noire ou blanche, donc déterminer si elle est blanche.
     Public Shared Function CouleurContrasteEstBlanche(ByVal Couleur As Color) As Boolean
         'Utilisation de la perception.
-        Dim SeuilPerception As Double = (Couleur.R * 0.3) + (Couleur.G * 0.59) + (Couleur.B * 0.11)
+        Dim LuminositePercue As Double = (Couleur.R * 0.3) + (Couleur.G * 0.59) + (Couleur.B * 0.11)
         ' The weighted sum ranges from 0 to 255. A value of 128 or less counts as a dark
         ' colour, which calls for white. For example, pure red gives 76.5, so white.
-        If SeuilPerception <= 128 Then
+        If LuminositePercue <= 128 Then
             Return True 'Blanche
         Else
             Return False 'Noire

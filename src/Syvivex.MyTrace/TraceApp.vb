@@ -34,7 +34,7 @@ Public Class TraceApp
         ' TraceLevel runs Off=0, Error=1, Warning=2, Info=3, Verbose=4, so a switch at Warning
         ' drops Info and Verbose messages, and Off drops everything.
         If _MonTraceSwitch.Level < TypeMessage Then Exit Sub
-        Trace.WriteLine(Date.Now.ToString("HH:mm:ss.fff") & Chr(9) & Message)
+        Trace.WriteLine(Date.Now.ToString("HH:mm:ss.fff") & vbTab & Message)
     End Sub
 
     Public Shared Sub Ecrire(ByVal ex As Exception)
